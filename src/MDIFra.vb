@@ -179,10 +179,12 @@ Public Class MDIFra
 
 
     Private Sub mnuFactFacturas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFactFacturas.Click
+        frmFraFactura.MdiParent = Me
         frmFraFactura.Show()
     End Sub
 
     Private Sub mnuFactFacturarAlbaranes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFactFacturarAlbaranes.Click
+        frmFraFacturarAlbaranes.MdiParent = Me
         frmFraFacturarAlbaranes.Show()
     End Sub
 
@@ -192,10 +194,12 @@ Public Class MDIFra
     End Sub
 
     Private Sub mnuFactRecibos_Click(sender As Object, e As EventArgs) Handles mnuFactRecibos.Click
+        frmFraRecibos.MdiParent = Me
         frmFraRecibos.Show()
     End Sub
 
     Private Sub mnuFactRemesas_Click(sender As Object, e As EventArgs) Handles mnuFactRemesas.Click
+        frmFraRemesas.MdiParent = Me
         frmFraRemesas.Show()
     End Sub
 
@@ -204,14 +208,17 @@ Public Class MDIFra
 #Region "Sección Informes"
 
     Private Sub mnuInfInformes_Click(sender As Object, e As EventArgs) Handles mnuInfInformes.Click
+        frmFraInformes.MdiParent = Me
         frmFraInformes.Show()
     End Sub
 
     Private Sub mnuInfEmiAlb_Click(sender As Object, e As EventArgs) Handles mnuInfEmiAlb.Click
+        frmFraEmiAlb.MdiParent = Me
         frmFraEmiAlb.Show()
     End Sub
 
     Private Sub mnuInfEmiFras_Click(sender As Object, e As EventArgs) Handles mnuInfEmiFras.Click
+        frmFraEmiFras.MdiParent = Me
         frmFraEmiFras.Show()
     End Sub
 

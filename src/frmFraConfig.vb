@@ -111,8 +111,6 @@ Public Class frmFraConfig
         strCon.Port = CUInt(strPort)
         strCon.UserID = txtUsuario.Text
 
-        strCon.IntegratedSecurity = False
-
         ' ************************************* 
         ' * Asignamos el ConnectionString a la conexion 
         ' ************************************* 
@@ -255,9 +253,9 @@ Public Class frmFraConfig
 
         frmFraMensaje.lblMensaje.Text = "Datos Guardados"
         frmFraMensaje.Show()
-        DateTime0 = Int(Timer)
+        DateTime0 = Int(DateAndTime.Timer)
         Do
-            DateTime1 = Timer
+            DateTime1 = DateAndTime.Timer
         Loop Until DateTime1 - DateTime0 >= 1
 
         frmFraMensaje.Close()

@@ -1,0 +1,2 @@
+Public Class frmFraAcercade
+End Class

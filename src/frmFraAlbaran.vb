@@ -1,0 +1,3 @@
+Public Class frmFraAlbaran
+    Inherits System.Windows.Forms.Form
+End Class

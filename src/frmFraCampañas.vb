@@ -1,0 +1,3 @@
+Public Class frmFraCampañas
+    Inherits System.Windows.Forms.Form
+End Class

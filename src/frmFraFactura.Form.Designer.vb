@@ -1,0 +1,4 @@
+Partial Class frmFraFactura
+    Private Sub InitializeComponent()
+    End Sub
+End Class

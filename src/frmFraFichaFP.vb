@@ -1,0 +1,3 @@
+Public Class frmFraFichaFP
+    Inherits System.Windows.Forms.Form
+End Class

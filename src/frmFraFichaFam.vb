@@ -1,0 +1,3 @@
+Public Class frmFraFichaFam
+    Inherits System.Windows.Forms.Form
+End Class

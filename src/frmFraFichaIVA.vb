@@ -1,0 +1,3 @@
+Public Class frmFraFichaIVA
+    Inherits System.Windows.Forms.Form
+End Class

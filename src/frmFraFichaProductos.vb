@@ -1,0 +1,3 @@
+Public Class frmFraFichaProductos
+    Inherits System.Windows.Forms.Form
+End Class

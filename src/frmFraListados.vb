@@ -1,0 +1,5 @@
+Public Class frmFraListados
+    Inherits System.Windows.Forms.Form
+    Public Listado As String
+    Public QryDs As String
+End Class
