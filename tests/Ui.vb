@@ -115,3 +115,26 @@ Public Module Ui
         Return c.Controls.Cast(Of Control)().SelectMany(Function(h) {h}.Concat(Todos(h)))
     End Function
 End Module
+
+''' <summary>
+''' Lo que hace el usuario en el listado de seleccion (frmFraListados): cuando se abra, elige la
+''' fila cuya columna dada tiene el valor dado (o ninguna, con Escape, si valor es Nothing).
+''' </summary>
+Public Module Listados
+    Public Sub ElegirEnListado(ByVal columna As String, ByVal valor As String)
+        Ui.AlAbrir(Of frmFraListados)(Sub(f)
+                                          If valor Is Nothing Then
+                                              f.Close()
+                                              Return
+                                          End If
+                                          For Each fila As DataGridViewRow In f.dgvListado.Rows
+                                              If CStr(fila.Cells(columna).Value & "") = valor Then
+                                                  f.dgvListado.CurrentCell = fila.Cells(columna)
+                                                  f.btnAceptar.PerformClick()
+                                                  Return
+                                              End If
+                                          Next
+                                          Throw New Exception("El listado no tiene " & columna & " = " & valor)
+                                      End Sub)
+    End Sub
+End Module
