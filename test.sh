@@ -8,7 +8,7 @@ bash db/start-db.sh
 bash tools/printer.sh || true
 if [ -z "$DISPLAY" ]; then
   export DISPLAY=:${MDIFRA_DISPLAY:-98}
-  xdpyinfo >/dev/null 2>&1 || { Xvfb "$DISPLAY" -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
+  xdpyinfo >/dev/null 2>&1 || { setsid Xvfb "$DISPLAY" -screen 0 1280x1024x24 >/dev/null 2>&1 < /dev/null & for i in $(seq 1 20); do xdpyinfo >/dev/null 2>&1 && break; sleep 0.5; done; }
 fi
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 cd tests/bin/Debug/net48

@@ -11,7 +11,7 @@ if ! mariadb-admin --socket="$sock" -uroot ping >/dev/null 2>&1; then
     mkdir -p "$dir"
     mariadb-install-db --datadir="$dir/data" --user=root --auth-root-authentication-method=normal >/dev/null
   fi
-  mariadbd --datadir="$dir/data" --socket="$sock" --port="$port" --bind-address=127.0.0.1 \
+  setsid mariadbd --datadir="$dir/data" --socket="$sock" --port="$port" --bind-address=127.0.0.1 \
     --user=root --pid-file="$dir/mysqld.pid" --log-error="$dir/error.log" >/dev/null 2>&1 &
   for i in $(seq 1 60); do
     mariadb-admin --socket="$sock" -uroot ping >/dev/null 2>&1 && break

@@ -111,6 +111,15 @@ Public Module Db
                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                        If f.GetType().Assembly Is GetType(modSyroRex).Assembly Then f.Dispose()
                    Next
+                   ' Tambien las instancias por defecto ya cerradas (ShowDialog no las libera)
+                   Dim formularios = Global.MDIFra.My.MyProject.Forms
+                   For Each campo In formularios.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
+                       Dim f = TryCast(campo.GetValue(formularios), Form)
+                       If f IsNot Nothing Then
+                           f.Dispose()
+                           campo.SetValue(formularios, Nothing)
+                       End If
+                   Next
                    If myConn IsNot Nothing Then myConn.Close()
                    myConn = Nothing
                End Sub)
