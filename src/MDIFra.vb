@@ -174,6 +174,7 @@ Public Class MDIFra
     Private Sub mnuFactAlbaranes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFactAlbaranes.Click
         ' Opened modelessly, so the menu stays usable while the window is open; a second click
         ' uses the same default instance.
+        frmFraAlbaran.MdiParent = Me
         frmFraAlbaran.Show()
     End Sub
 
