@@ -1260,6 +1260,7 @@ Module modSyroRex
                     rAlb.FraNum = numIdAlb
                     rFra.fecha = .Item("Fecha")
                     rFra.FP_Id = .Item("FP_Id")
+                    rFra.RIva_Id = .Item("RIva_Id")
                     rFra.Cl_Id = .Item("Cl_Id")
                 End With
 
@@ -1375,6 +1376,9 @@ Module modSyroRex
                     dRow.Item("Sel") = False
                     dRow.Item("Impr") = False
                     dRow.Item("Conta") = False
+                    ' No withholding: the invoice readers cast Ret and ImpRet without a Null check.
+                    dRow.Item("Ret") = 0
+                    dRow.Item("ImpRet") = 0
                     If insertObs Then dRow.Item("ObservFraImpr") = rAlb.ObservFra
                     dSet.Tables("Facturas").Rows.Add(dRow)
                     daAlb.Update(dSet, "Facturas")
@@ -1507,6 +1511,9 @@ Module modSyroRex
                 dRow.Item("Sel") = False
                 dRow.Item("Impr") = False
                 dRow.Item("Conta") = False
+                ' No withholding: the invoice readers cast Ret and ImpRet without a Null check.
+                dRow.Item("Ret") = 0
+                dRow.Item("ImpRet") = 0
                 If insertObs Then dRow.Item("ObservFraImpr") = rAlb.ObservFra
                 dSet.Tables("Facturas").Rows.Add(dRow)
                 daAlb.Update(dSet, "Facturas")
@@ -1818,9 +1825,11 @@ Module modSyroRex
                                 ' The surcharge is added only when the invoice's RIva_Id is 2,
                                 ' using the Rec rate of the same IVA type.
                                 If rFra.RIva_Id = 2 Then
+                                    ' Only this line's part of the running surcharge goes into its quota.
+                                    impor = LIva(num).crec
                                     LIva(num).crec = LIva(num).crec + (importe * LIva(num).Rec / 100)
                                     LIva(num).crec = FormatNum(LIva(num).crec, 2, True)
-                                    cuotaIva = cuotaIva + LIva(num).crec
+                                    cuotaIva = cuotaIva + LIva(num).crec - impor
                                 End If
 
                             End If
@@ -2201,6 +2210,18 @@ salir1:
             comando = New MySqlCommand(strSQL, myConn)
             rFra.Fra_Id = ValCDbl(comando.ExecuteScalar())
             comando.Dispose()
+            ' The receipts and the surcharge below need the invoice's own number, date, client, FP
+            ' and RIva_Id, not only its Fra_Id.
+            daAlb = New MySqlDataAdapter("SELECT * FROM Facturas WHERE Fra_Id = @Fra_Id", myConn)
+            daAlb.SelectCommand.Parameters.AddWithValue("@Fra_Id", rFra.Fra_Id)
+            daAlb.Fill(dSet, "Fra")
+            With dSet.Tables("Fra").Rows(0)
+                rFra.numero = .Item("Numero")
+                rFra.fecha = .Item("Fecha")
+                rFra.Cl_Id = .Item("Cl_Id")
+                rFra.FP_Id = .Item("FP_Id")
+                rFra.RIva_Id = .Item("RIva_Id")
+            End With
 
             strSQL = "SELECT * FROM Detalles WHERE Fra_Id = " & rFra.Fra_Id.ToString
             daAlb = New MySqlDataAdapter(strSQL, myConn)
@@ -2220,9 +2241,11 @@ salir1:
                                 LIva(num).base += importe
                                 LIva(num).civa += cuotaIva
                                 If rFra.RIva_Id = 2 Then
+                                    ' Only this line's part of the running surcharge goes into its quota.
+                                    impor = LIva(num).crec
                                     LIva(num).crec = LIva(num).crec + (importe * LIva(num).Rec / 100)
                                     LIva(num).crec = FormatNum(LIva(num).crec, 2, True)
-                                    cuotaIva = cuotaIva + LIva(num).crec
+                                    cuotaIva = cuotaIva + LIva(num).crec - impor
                                 End If
                             End If
                         Next
