@@ -16,7 +16,6 @@ Public Class frmFraListados
     Private dsBase As DataSet
     Private daListado As MySqlDataAdapter
     Private mRow As DataRow
-    Private mColum As Integer
 
 #Region " Form "
 
@@ -33,38 +32,73 @@ Public Class frmFraListados
         ' A list closed without a pick must not read as a pick of the last record.
         SelectItem = False
 
+        ' The grid shows only the columns named here, in this order. Each grid column is named
+        ' as the table column it shows. Mono does not honour DisplayIndex, so the columns are
+        ' added rather than generated and reordered.
+        dgvListado.AutoGenerateColumns = False
         Select Case Listado
             Case "Clientes"
                 Me.Text = "Listado de Clientes"
                 sqlSelect = "SELECT * FROM Clientes ORDER BY Codigo"
+                VerColumna("Codigo", "Código", 80)
+                VerColumna("Cuenta", "Nombre", 250)
+                VerColumna("Poblacion", "Población", 130)
+                VerColumna("NIF", "NIF", 90)
             Case "Facturas"
                 Me.Text = "Listado de Facturas"
                 sqlSelect = "SELECT Facturas.*, Clientes.Cuenta FROM Facturas INNER JOIN Clientes ON Facturas.Cl_Id = Clientes.Cl_Id ORDER BY Facturas.Numero"
+                VerColumna("Numero", "Factura Nº", 80)
+                VerColumna("Fecha", "Fecha", 80)
+                VerColumna("Cuenta", "Cliente", 250)
+                VerColumna("Importe", "Importe", 90)
             Case "Albaranes"
                 Me.Text = "Listado de Albaranes"
                 sqlSelect = "SELECT Albaranes.*, Clientes.Cuenta FROM Albaranes INNER JOIN Clientes ON Albaranes.Cl_Id = Clientes.Cl_Id ORDER BY Albaranes.Numero"
                 If QryDs <> "" Then sqlSelect = QryDs
+                VerColumna("Numero", "Albaran Nº", 80)
+                VerColumna("Fecha", "Fecha", 80)
+                VerColumna("Cuenta", "Cliente", 220)
+                VerColumna("Importe", "Importe", 90)
+                VerColumna("FraNum", "Factura Nº", 80)
             Case "FP"
                 Me.Text = "Listado de Formas de Pago"
                 sqlSelect = "SELECT * FROM FP"
+                VerColumna("Nombre", "Forma de Pago", 250)
+                VerColumna("Plazos", "Plazos", 60)
+                VerColumna("PDias", "Días 1er Plazo", 90)
+                VerColumna("MDias", "Días entre Plazos", 100)
             Case "Familias"
                 Me.Text = "Listado de Familias"
                 sqlSelect = "SELECT * FROM Familias ORDER BY Nombre"
+                VerColumna("Nombre", "Familia", 250)
+                VerColumna("Nemo", "Nemo", 80)
             Case "Productos"
                 Me.Text = "Listado de Productos"
                 sqlSelect = "SELECT Productos.*, Familias.Nombre AS FNombre, Familias.Nemo AS FNemo, Iva.Iva FROM (Productos LEFT JOIN Familias ON Productos.Fam_Id = Familias.Fam_Id) LEFT JOIN Iva ON Productos.Iva_Id = Iva.Iva_Id ORDER BY Productos.Codigo"
+                VerColumna("Codigo", "Código", 80)
+                VerColumna("Nombre", "Producto", 250)
+                VerColumna("Precio", "Precio", 80)
+                VerColumna("FNombre", "Familia", 140)
             Case "RIva"
                 Me.Text = "Listado de Regímenes de Iva"
                 sqlSelect = "SELECT * FROM RIva"
+                VerColumna("Nombre", "Régimen de Iva", 250)
             Case "EstRec"
                 Me.Text = "Listado de Estados del Recibo"
                 sqlSelect = "SELECT * FROM EstRec"
+                VerColumna("Nombre", "Estado del Recibo", 250)
             Case "CtaBanco"
                 Me.Text = "Listado de Cuentas Bancarias"
                 sqlSelect = "SELECT * FROM CtaBanco"
+                VerColumna("Banco", "Banco", 150)
+                VerColumna("BIC", "BIC", 90)
+                VerColumna("IBAN", "IBAN", 220)
+                VerColumna("SufijoRecibos", "Sufijo", 60)
             Case "Campañas"
                 Me.Text = "Listado de Campañas"
                 sqlSelect = "SELECT * FROM CFra"
+                VerColumna("Nombre", "Campaña", 300)
+                VerColumna("Doc", "Doc", 50)
         End Select
         QryDs = ""
 
@@ -76,67 +110,17 @@ Public Class frmFraListados
             dgvListado.DataSource = dsBase.Tables("Listado").DefaultView
         Catch ex As Exception
             MsgBox(ex.Message)
-            Exit Sub
         End Try
-
-        ' Only the columns named below are shown, in this order. The grid columns keep the table's
-        ' column names.
-        For Each col As DataGridViewColumn In dgvListado.Columns
-            col.Visible = False
-        Next
-        mColum = 0
-        Select Case Listado
-            Case "Clientes"
-                VerColumna("Codigo", "Código", 80)
-                VerColumna("Cuenta", "Nombre", 250)
-                VerColumna("Poblacion", "Población", 130)
-                VerColumna("NIF", "NIF", 90)
-            Case "Facturas"
-                VerColumna("Numero", "Factura Nº", 80)
-                VerColumna("Fecha", "Fecha", 80)
-                VerColumna("Cuenta", "Cliente", 250)
-                VerColumna("Importe", "Importe", 90)
-            Case "Albaranes"
-                VerColumna("Numero", "Albaran Nº", 80)
-                VerColumna("Fecha", "Fecha", 80)
-                VerColumna("Cuenta", "Cliente", 220)
-                VerColumna("Importe", "Importe", 90)
-                VerColumna("FraNum", "Factura Nº", 80)
-            Case "FP"
-                VerColumna("Nombre", "Forma de Pago", 250)
-                VerColumna("Plazos", "Plazos", 60)
-                VerColumna("PDias", "Días 1er Plazo", 90)
-                VerColumna("MDias", "Días entre Plazos", 100)
-            Case "Familias"
-                VerColumna("Nombre", "Familia", 250)
-                VerColumna("Nemo", "Nemo", 80)
-            Case "Productos"
-                VerColumna("Codigo", "Código", 80)
-                VerColumna("Nombre", "Producto", 250)
-                VerColumna("Precio", "Precio", 80)
-                VerColumna("FNombre", "Familia", 140)
-            Case "RIva"
-                VerColumna("Nombre", "Régimen de Iva", 250)
-            Case "EstRec"
-                VerColumna("Nombre", "Estado del Recibo", 250)
-            Case "CtaBanco"
-                VerColumna("Banco", "Banco", 150)
-                VerColumna("BIC", "BIC", 90)
-                VerColumna("IBAN", "IBAN", 220)
-                VerColumna("SufijoRecibos", "Sufijo", 60)
-            Case "Campañas"
-                VerColumna("Nombre", "Campaña", 300)
-                VerColumna("Doc", "Doc", 50)
-        End Select
     End Sub
 
     Private Sub VerColumna(ByVal nombre As String, ByVal titulo As String, ByVal ancho As Integer)
-        If Not dgvListado.Columns.Contains(nombre) Then Exit Sub
-        dgvListado.Columns(nombre).Visible = True
-        dgvListado.Columns(nombre).HeaderText = titulo
-        dgvListado.Columns(nombre).Width = ancho
-        dgvListado.Columns(nombre).DisplayIndex = mColum
-        mColum = mColum + 1
+        Dim col As New DataGridViewTextBoxColumn
+
+        col.Name = nombre
+        col.DataPropertyName = nombre
+        col.HeaderText = titulo
+        col.Width = ancho
+        dgvListado.Columns.Add(col)
     End Sub
 
 #End Region
