@@ -91,7 +91,7 @@ Public Class frmFraListados
                 Me.Text = "Listado de Cuentas Bancarias"
                 sqlSelect = "SELECT * FROM CtaBanco"
                 VerColumna("Banco", "Banco", 150)
-                VerColumna("BIC", "BIC", 90)
+                VerColumna("BIC", "BIC", 100)
                 VerColumna("IBAN", "IBAN", 220)
                 VerColumna("SufijoRecibos", "Sufijo", 60)
             Case "Campañas"
