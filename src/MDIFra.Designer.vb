@@ -230,7 +230,7 @@ Partial Class MDIFra
         '
         Me.mnuFactCampañas.Name = "mnuFactCampañas"
         Me.mnuFactCampañas.Size = New System.Drawing.Size(172, 22)
-        Me.mnuFactCampañas.Text = "Campañss"
+        Me.mnuFactCampañas.Text = "Campañas"
         '
         'ToolStripSeparator3
         '
