@@ -67,15 +67,6 @@ Public Class AlbaranTests
                                             End Sub)
     End Sub
 
-    ''' <summary>Hace del listado (aun sin ventana): deja regAlb con el numero y SelectItem y cierra.</summary>
-    Private Sub ElegirAlbaran(ByVal numero As Integer)
-        Ui.AlAbrir(Of frmFraListados)(Sub(f)
-                                          regAlb.numero = numero
-                                          SelectItem = True
-                                          f.Close()
-                                      End Sub)
-    End Sub
-
     ''' <summary>Elige un producto para la fila con "Listado Productos" y teclea sus unidades.</summary>
     Private Sub Linea(ByVal f As frmFraAlbaran, ByVal fila As Integer, ByVal prodId As Integer, ByVal unidades As String)
         ElegirProducto(prodId)
@@ -154,7 +145,7 @@ Public Class AlbaranTests
         Arrancar()
         Nota(1, 1, 30, 9)
         Dim f = Ventana()
-        ElegirAlbaran(1)
+        Listados.ElegirEnListado("Numero", "1")
         Ui.Run(Sub() Pulsar(f.ToolStrip1, "Abrir"))
         Assert.Equal("Ana Perez", Ui.Run(Function() f.txtCliNombre.Text))
         Assert.Equal("39,00", Ui.Run(Function() f.lblBaseImponible.Text))
@@ -176,7 +167,7 @@ Public Class AlbaranTests
         Arrancar()
         Nota(1, 1, 30)
         Dim f = Ventana()
-        ElegirAlbaran(1)
+        Listados.ElegirEnListado("Numero", "1")
         Ui.Run(Sub() Pulsar(f.ToolStrip1, "Abrir"))
         Ui.Run(Sub() Pulsar(f.ToolStrip1, "Eliminar"))
 
@@ -196,7 +187,7 @@ Public Class AlbaranTests
                    FacturarAlbaran(2, 1, FechaFra.FechaAlbaran, Today, False, False, True, False)
                End Sub)
         Dim f = Ventana()
-        ElegirAlbaran(1)
+        Listados.ElegirEnListado("Numero", "1")
         Ui.Run(Sub() Pulsar(f.ToolStrip1, "Abrir"))
         Assert.Equal("Facturado en la Factura Nº 1", Ui.Run(Function() f.lblNumFra.Text))
         Assert.False(Ui.Run(Function() f.Panel1.Enabled))
