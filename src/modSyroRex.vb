@@ -1260,8 +1260,8 @@ Module modSyroRex
                     rAlb.FraNum = numIdAlb
                     rFra.fecha = .Item("Fecha")
                     rFra.FP_Id = .Item("FP_Id")
-                    rFra.RIva_Id = .Item("RIva_Id")
                     rFra.Cl_Id = .Item("Cl_Id")
+                    rFra.RIva_Id = .Item("RIva_Id")
                 End With
 
                 If Not rFra.Cl_Id = rAlb.Cl_Id Then
@@ -1825,11 +1825,12 @@ Module modSyroRex
                                 ' The surcharge is added only when the invoice's RIva_Id is 2,
                                 ' using the Rec rate of the same IVA type.
                                 If rFra.RIva_Id = 2 Then
-                                    ' Only this line's part of the running surcharge goes into its quota.
-                                    impor = LIva(num).crec
+                                    ' The line takes its share of the running surcharge: the new
+                                    ' total less the old one.
+                                    cuotaIva = cuotaIva - LIva(num).crec
                                     LIva(num).crec = LIva(num).crec + (importe * LIva(num).Rec / 100)
                                     LIva(num).crec = FormatNum(LIva(num).crec, 2, True)
-                                    cuotaIva = cuotaIva + LIva(num).crec - impor
+                                    cuotaIva = cuotaIva + LIva(num).crec
                                 End If
 
                             End If
@@ -2210,11 +2211,12 @@ salir1:
             comando = New MySqlCommand(strSQL, myConn)
             rFra.Fra_Id = ValCDbl(comando.ExecuteScalar())
             comando.Dispose()
-            ' The receipts and the surcharge below need the invoice's own number, date, client, FP
-            ' and RIva_Id, not only its Fra_Id.
-            daAlb = New MySqlDataAdapter("SELECT * FROM Facturas WHERE Fra_Id = @Fra_Id", myConn)
-            daAlb.SelectCommand.Parameters.AddWithValue("@Fra_Id", rFra.Fra_Id)
-            daAlb.Fill(dSet, "Fra")
+
+            ' The totals and the receipts below need the invoice's VAT regime, number, date,
+            ' customer and payment form, not only its Fra_Id.
+            dAd = New MySqlDataAdapter("SELECT * FROM Facturas WHERE Fra_Id = @Fra_Id", myConn)
+            dAd.SelectCommand.Parameters.AddWithValue("@Fra_Id", rFra.Fra_Id)
+            dAd.Fill(dSet, "Fra")
             With dSet.Tables("Fra").Rows(0)
                 rFra.numero = .Item("Numero")
                 rFra.fecha = .Item("Fecha")
@@ -2222,6 +2224,7 @@ salir1:
                 rFra.FP_Id = .Item("FP_Id")
                 rFra.RIva_Id = .Item("RIva_Id")
             End With
+            dSet.Tables.Remove("Fra")
 
             strSQL = "SELECT * FROM Detalles WHERE Fra_Id = " & rFra.Fra_Id.ToString
             daAlb = New MySqlDataAdapter(strSQL, myConn)
@@ -2241,11 +2244,12 @@ salir1:
                                 LIva(num).base += importe
                                 LIva(num).civa += cuotaIva
                                 If rFra.RIva_Id = 2 Then
-                                    ' Only this line's part of the running surcharge goes into its quota.
-                                    impor = LIva(num).crec
+                                    ' The line takes its share of the running surcharge: the new
+                                    ' total less the old one.
+                                    cuotaIva = cuotaIva - LIva(num).crec
                                     LIva(num).crec = LIva(num).crec + (importe * LIva(num).Rec / 100)
                                     LIva(num).crec = FormatNum(LIva(num).crec, 2, True)
-                                    cuotaIva = cuotaIva + LIva(num).crec - impor
+                                    cuotaIva = cuotaIva + LIva(num).crec
                                 End If
                             End If
                         Next
