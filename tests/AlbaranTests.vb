@@ -28,7 +28,7 @@ Public Class AlbaranTests
         Ui.Run(Sub() AbrirBaseDatos())
     End Sub
 
-''' <summary>
+    ''' <summary>
     ''' Pulsa el boton de la barra con ese Text. Bajo Mono, ToolStripItem.PerformClick no levanta el
     ''' ItemClicked de la barra, que es donde el programa atiende sus botones; un clic de raton si.
     ''' </summary>
