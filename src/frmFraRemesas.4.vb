@@ -252,7 +252,7 @@ Partial Public Class frmFraRemesas
     ''' Builds a creditor identifier shaped as ES + two check digits + three-character suffix + NIF.
     ''' The check digits cover only the NIF and "ES00", never the suffix.
     ''' </summary>
-    Private Function IdentificadorAcreedorPresentadorSpain(
+    Friend Function IdentificadorAcreedorPresentadorSpain(
                      ByVal sufijo As String,
                      ByVal nif As String
                      ) As String

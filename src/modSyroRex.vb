@@ -681,7 +681,7 @@ Module modSyroRex
         End If
         'Si tiene decimales...
         If n Then
-            formato = "#." & StrDup(Decimales, "#")
+            formato = "0." & StrDup(Decimales, "#")
             numero = Format(number, formato)
             'Extraemos la parte entera y decimal
             entero = Left(numero, n - 1)
