@@ -51,8 +51,8 @@ Public Class frmFraImpresos
 
     'Ancho util de un A4 con margenes de media pulgada
     Const ANCHO As Integer = 727
-    'Las columnas van en centesimas de pulgada; K las pasa a puntos
-    Const K As Single = 0.72F
+    'Las columnas van en centesimas de pulgada; K las pasa a las unidades de la pagina
+    Dim K As Single = 1
     Const IMP As String = "#,##0.00"
     'Columnas de las lineas de factura y albaran, y de los totales
     ReadOnly CLIN() As Integer = {0, 75, 75, 275, 350, -80, 430, -75, 505, -45, 550, -105, 655, -72}
@@ -100,7 +100,7 @@ Public Class frmFraImpresos
             Case "Clientes", "Clientes Alf"
                 orden = If(PrintDoc = "Clientes", "Codigo", "Cuenta")
                 tbl = Tabla("SELECT Codigo, Cuenta, Direccion, CodPostal, Poblacion, NIF FROM Clientes ORDER BY " & orden)
-                c = {0, 60, 60, 220, 280, 205, 485, 45, 530, 125, 655, 72}
+                c = {0, 60, 60, 220, 280, 205, 485, 45, 530, 115, 645, 82}
                 Titulo("Listado de Clientes por " & If(PrintDoc = "Clientes", "Código", "Nombre"))
                 Columnas(c, "Código", "Nombre", "Dirección", "C.P.", "Población", "NIF")
                 For Each myRow In tbl.Rows
@@ -160,12 +160,12 @@ Public Class frmFraImpresos
 
             Case "ListAlbaranes", "ListFacturas"
                 tbl = Tabla(QryDs)
-                c = {0, -60, 70, 80, 150, 330, 480, -120, 600, -127}
+                c = {0, -60, 70, 80, 150, 360, 510, -80, 600, -127}
                 Titulo("Listado de " & If(PrintDoc = "ListAlbaranes", "Albaranes", "Facturas"))
-                Columnas(c, "Número", "Fecha", "Cliente", "Importe", If(PrintDoc = "ListAlbaranes", "Factura", ""))
+                Columnas(c, "Número", "Fecha", "Cliente", If(PrintDoc = "ListAlbaranes", "Factura", ""), "Importe")
                 For Each myRow In tbl.Rows
-                    Fila(c, fNormal, Txt(myRow("Numero"), "0000"), Txt(myRow("Fecha"), "dd/MM/yyyy"), Txt(myRow("Cuenta")), Txt(myRow("Importe"), IMP),
-                         If(PrintDoc = "ListAlbaranes" AndAlso ValCDbl(myRow("FraNum")) <> 0, Txt(myRow("FraNum"), "0000"), ""))
+                    Fila(c, fNormal, Txt(myRow("Numero"), "0000"), Txt(myRow("Fecha"), "dd/MM/yyyy"), Txt(myRow("Cuenta")),
+                         If(PrintDoc = "ListAlbaranes" AndAlso ValCDbl(myRow("FraNum")) <> 0, Txt(myRow("FraNum"), "0000"), ""), Txt(myRow("Importe"), IMP))
                 Next
                 Total(If(PrintDoc = "ListAlbaranes", "Albaranes : ", "Facturas : ") & tbl.Rows.Count, Suma(tbl))
 
@@ -655,18 +655,24 @@ Public Class frmFraImpresos
     ''' cabecera (Cab) del renglon que sigue.
     ''' </summary>
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
-        Dim x As Single = e.MarginBounds.Left * K
-        Dim y As Single = e.MarginBounds.Top * K
+        Dim x, y As Single
         Dim inicio As Integer = mPos
         Dim r As Renglon
         Dim alto As Single
         Dim i As Integer
         '------------------------------------------------------------------
-        ' Se dibuja en puntos: al imprimir bajo Mono el texto va siempre en puntos, sea cual sea
-        ' PageUnit, y asi texto y recuadros coinciden en la impresora y en la vista previa.
-        e.Graphics.PageUnit = GraphicsUnit.Point
+        ' En la impresora se dibuja en puntos: alli Mono pone el texto siempre en puntos, sea cual
+        ' sea PageUnit. La vista previa dibuja en las unidades por defecto (centesimas de pulgada).
+        If TypeOf PrintDocument1.PrintController Is StandardPrintController Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            K = 0.72F
+        Else
+            K = 1
+        End If
+        x = e.MarginBounds.Left * K
+        y = e.MarginBounds.Top * K
         mPagina += 1
-        e.Graphics.DrawString("Página " & mPagina, fPequeña, Brushes.Black, x + (ANCHO - 40) * K, e.MarginBounds.Bottom * K + 10)
+        e.Graphics.DrawString("Página " & mPagina, fPequeña, Brushes.Black, x + (ANCHO - 40) * K, (e.MarginBounds.Bottom + 14) * K)
         If mPos > 0 AndAlso mPos < mRenglones.Count AndAlso Not mRenglones(mPos).Salto AndAlso mRenglones(mPos).Cab IsNot Nothing Then
             For Each r In mRenglones(mPos).Cab
                 y = Dibujar(e.Graphics, r, x, y)
@@ -711,12 +717,12 @@ Public Class frmFraImpresos
             If r.Caja Then
                 g.DrawRectangle(Pens.Black, rc.X, rc.Y, rc.Width, rc.Height)
                 If texto.Contains(vbLf) Then
-                    g.DrawString(texto.Substring(texto.IndexOf(vbLf) + 1), r.Fuente, Brushes.Black, New RectangleF(rc.X + 2, rc.Y + 7, rc.Width - 4, rc.Height - 5), sf)
+                    g.DrawString(texto.Substring(texto.IndexOf(vbLf) + 1), r.Fuente, Brushes.Black, New RectangleF(rc.X + 3 * K, rc.Y + 10 * K, rc.Width - 6 * K, rc.Height - 6 * K), sf)
                     texto = texto.Substring(0, texto.IndexOf(vbLf))
                 End If
-                g.DrawString(texto, fPequeña, Brushes.Black, New RectangleF(rc.X + 2, rc.Y + 1, rc.Width - 4, 8), sf)
+                g.DrawString(texto, fPequeña, Brushes.Black, New RectangleF(rc.X + 3 * K, rc.Y + 1 * K, rc.Width - 6 * K, 11 * K), sf)
             ElseIf texto <> "" Then
-                g.DrawString(texto, r.Fuente, Brushes.Black, New RectangleF(rc.X + 1, rc.Y, rc.Width - 2, rc.Height + 4), sf)
+                g.DrawString(texto, r.Fuente, Brushes.Black, New RectangleF(rc.X + 2 * K, rc.Y, rc.Width - 4 * K, rc.Height + 6 * K), sf)
             End If
         Next
         Return y + alto

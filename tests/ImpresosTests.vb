@@ -207,7 +207,7 @@ Public Class ImpresosTests
         Assert.Matches("Facturas : 2\s+412,50", s)
         Db.Exec("INSERT INTO Albaranes (Alb_Id, Numero, Fecha, Cl_Id, Importe, FraNum, Sel, Impr) VALUES (91, 3, '2026-02-01', 51, 121, 8, 1, 0)")
         s = Vista(Sub() Pedir("ListAlbaranes", "SELECT Albaranes.Sel, Albaranes.Impr, Albaranes.Alb_Id, Albaranes.Numero, Albaranes.Fecha, Clientes.Cuenta, Albaranes.Importe, Albaranes.FraNum, Albaranes.Cl_Id, Albaranes.FP_Id FROM Albaranes INNER JOIN Clientes ON Albaranes.Cl_Id = Clientes.Cl_Id ORDER BY Albaranes.Numero"))
-        Assert.Matches("0003\s+01/02/2026\s+Zapateria Zaragoza\s+121,00\s+0008", s)
+        Assert.Matches("0003\s+01/02/2026\s+Zapateria Zaragoza\s+0008\s+121,00", s)
         s = Vista(Sub() Pedir("ListRecibos", QryRecibos & " ORDER BY Recibos.Vto"))
         Assert.Matches("FRA 0007\s+1/1\s+Almacenes Bilbao\s+01/03/2026\s+01/04/2026\s+Pendiente\s+352,00", s)
         Assert.Matches("Recibos : 2\s+412,50", s)
