@@ -573,6 +573,10 @@ Public Class frmFraEmiAlb
 
         Me.Cursor = Cursors.WaitCursor
 
+        ' The tick still being edited, and the current row still open for edit, are committed
+        ' first; otherwise Update would not send the last change.
+        If dgvFacturas.IsCurrentCellInEditMode Then dgvFacturas.EndEdit()
+        If Not IsNothing(dgvFacturas.CurrentCell) Then dsBase.Tables("Albaranes").Rows(dgvFacturas.CurrentCell.RowIndex).EndEdit()
         ' === Tabla Maestro Albaranes        
         daAlbaranes.Update(dsBase, "Albaranes")
 

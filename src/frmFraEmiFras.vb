@@ -737,6 +737,9 @@ Public Class frmFraEmiFras
         '------------------------------------------------------------------
         Me.Cursor = Cursors.WaitCursor
         '------------------------------------------------------------------
+        ' As in the print handlers, the last tick is committed before Update.
+        If dgvFacturas.IsCurrentCellInEditMode Then dgvFacturas.EndEdit()
+        If Not IsNothing(dgvFacturas.CurrentCell) Then dsListado.Tables("Facturas").Rows(dgvFacturas.CurrentCell.RowIndex).EndEdit()
         daListado.Update(dsListado, "Facturas")
         Application.DoEvents()
         '------------------------------------------------------------------
@@ -871,6 +874,7 @@ Public Class frmFraEmiFras
             mregCli.Banco = myRow("Banco")
             mregCli.BIC = myRow("BIC")
             mregCli.IBAN = myRow("IBAN")
+            mregCli.CliAsJuridica = myRow("CliAsJuridica")
             '------------------------------------------------------------------
             mregCli.ObservInt = ValString(myRow("ObservInt"), 0, "")
             '------------------------------------------------------------------
@@ -1025,7 +1029,7 @@ Public Class frmFraEmiFras
         xmlw.WriteStartElement("Batch")
         '-------------------------------------------------------------------------------
         '            <BatchIdentifier>
-        codTaxType = regEmp.NIF & Format(mregFra.numero.ToString, "000000")
+        codTaxType = regEmp.NIF & Format(mregFra.numero, "000000")
         xmlw.WriteStartElement("BatchIdentifier")    '"BatchIdentifier"
         xmlw.WriteString(codTaxType)
         xmlw.WriteEndElement()               'BatchIdentifier
