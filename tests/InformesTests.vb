@@ -56,10 +56,11 @@ Public Class InformesTests
                End Sub)
         Assert.Equal("18,15", Ui.Run(Function() f.lblImporte.Text))
         Assert.Equal(2, CInt(Db.Valor("SELECT Numero FROM Albaranes WHERE Sel = 1")))
+        ' Se emiten en la vista previa: solo el albaran marcado, que queda impreso
+        Ui.AlAbrir(Of PrintPreviewDialog)(Sub(d) d.Close())
         Ui.Run(Sub() f.mnuImpEmitir.PerformClick())
-        Dim impreso = Ui.Run(Function() Global.MDIFra.My.MyProject.Forms.frmFraImpresos)
-        Assert.Equal("EmiAlbaranes", impreso.PrintDoc)
-        Assert.Equal({2}, Db.Tabla(impreso.QryDs).Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Numero"))).ToArray())
+        Assert.Equal("EmiAlbaranes", Ui.Run(Function() Global.MDIFra.My.MyProject.Forms.frmFraImpresos.PrintDoc))
+        Assert.Equal({2}, Db.Tabla("SELECT Numero FROM Albaranes WHERE Impr = 1").Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Numero"))).ToArray())
     End Sub
 
     <Fact>
@@ -78,8 +79,12 @@ Public Class InformesTests
     End Sub
 
     <Fact>
-    Public Sub EmitirFacturasMuestraYEmiteLasSeleccionadas()
+    Public Sub EmitirFacturasMuestraYEmiteLasSeleccionadasEnUnPdf()
         Informes.Preparar()
+        Dim carpeta = IO.Path.Combine(IO.Path.GetTempPath(), "mdifra-informes")
+        If IO.Directory.Exists(carpeta) Then IO.Directory.Delete(carpeta, True)
+        IO.Directory.CreateDirectory(carpeta)
+        Ui.Run(Sub() strDirectorio = carpeta)
         Dim f = Informes.Abrir(Function(m) m.mnuInfEmiFras, Function() Global.MDIFra.My.MyProject.Forms.frmFraEmiFras)
         Ui.Run(Sub()
                    f.btnMostrar.PerformClick()
@@ -87,9 +92,8 @@ Public Class InformesTests
                    f.mnuImpEmitirPdfTodas.PerformClick()
                End Sub)
         Assert.Equal("145,20", Ui.Run(Function() f.lblImporte.Text))
-        Dim impreso = Ui.Run(Function() Global.MDIFra.My.MyProject.Forms.frmFraImpresos)
-        Assert.Equal("EmiFacturasPDFTodas", impreso.PrintDoc)
-        Assert.Equal({1}, Db.Tabla(impreso.QryDs).Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Numero"))).ToArray())
+        Assert.Equal({"FX0001.pdf"}, IO.Directory.GetFiles(carpeta).Select(Function(a) IO.Path.GetFileName(a)).ToArray())
+        Assert.Equal({1}, Db.Tabla("SELECT Numero FROM Facturas WHERE Sel = 1").Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Numero"))).ToArray())
     End Sub
 
     <Fact>
