@@ -97,21 +97,26 @@ Public Class InformesTests
     End Sub
 
     <Fact>
-    Public Sub EliminarFacturasConVencimientosBorraSusRecibosYSinEllosLosDeja()
+    Public Sub EliminarFacturasConSusAlbaranesYVencimientosOSinEllos()
         Informes.Preparar()
-        Dim f = Informes.Abrir(Function(m) m.mnuInfEmiFras, Function() Global.MDIFra.My.MyProject.Forms.frmFraEmiFras)
+        ' El albaran 1 esta en la factura 1; la factura 2 tambien tiene un recibo
+        Db.Exec("UPDATE Albaranes SET FraNum = 1 WHERE Numero = 1; UPDATE Detalles SET Fra_Id = 1 WHERE Alb_Id = 1")
         Db.Exec("INSERT INTO Recibos (Numero,Cl_Id,Fra_Id,Importe,ER_Id) VALUES ('FRA 0002',2,2,30.25,1)")
+        Dim f = Informes.Abrir(Function(m) m.mnuInfEmiFras, Function() Global.MDIFra.My.MyProject.Forms.frmFraEmiFras)
         Ui.Run(Sub()
                    f.btnMostrar.PerformClick()
                    Informes.Marcar(f.dgvFacturas, 0)
+                   f.chkDelAlbaranes.Checked = True
                    f.chkDelVtos.Checked = True
                    f.mnuEliminarSel.PerformClick()
                    Informes.Marcar(f.dgvFacturas, 0)
+                   f.chkDelAlbaranes.Checked = False
                    f.chkDelVtos.Checked = False
                    f.mnuEliminarSel.PerformClick()
                End Sub)
         Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM Facturas")))
-        Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM Detalles WHERE Fra_Id IS NOT NULL")))
+        Assert.Equal({2}, Db.Tabla("SELECT Numero FROM Albaranes").Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Numero"))).ToArray())
+        Assert.Equal({"2 Tornillo"}, Db.Tabla("SELECT Alb_Id, Concepto FROM Detalles").Rows.Cast(Of DataRow)().Select(Function(r) r("Alb_Id") & " " & r("Concepto")).ToArray())
         Assert.Equal({2}, Db.Tabla("SELECT Fra_Id FROM Recibos").Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("Fra_Id"))).ToArray())
     End Sub
 End Class
