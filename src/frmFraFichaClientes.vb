@@ -908,6 +908,9 @@ Public Class frmFraFichaClientes
                 myConn.Close()
             End If
 
+            ' Fill only adds or refreshes rows, so the list is emptied first or the deleted client
+            ' would stay in it.
+            dsBase.Tables("CoClientes").Clear()
             daFicha.Fill(dsBase, "CoClientes")
 
             mFichaChange = False

@@ -364,6 +364,9 @@ Public Class frmFraFichaCoIng
             daFicha.Update(dsBase, "CoIngresos")
 
             ' volver a llenar el dataset para mantener sincronizados los datos
+            ' The inserted row does not get the CoIng_Id the database gave it, so it is cleared
+            ' first, or the refill would add the account a second time.
+            If mFichaNew Then dsBase.Tables("CoIngresos").Rows.Clear()
             daFicha.Fill(dsBase, "CoIngresos")
             ' The new row is taken to be the last one in the view order.
             If mFichaNew Then

@@ -485,8 +485,8 @@ Public Class frmFraFichaEmpresa
 
         Select Case strItem
             Case "Nuevo"
-                ' mCtaBancoNew is not cleared anywhere in this form, so after Nuevo every Guardar
-                ' on this toolbar adds another CtaBanco row. txtSufijoRecibos keeps its text.
+                ' GuardarCtaBanco adds a CtaBanco row and clears mCtaBancoNew. txtSufijoRecibos
+                ' keeps its text.
                 mCtaBancoNew = True
                 txtBanco.Text = ""
                 txtBIC.Text = ""
@@ -497,9 +497,9 @@ Public Class frmFraFichaEmpresa
                 Try
                     If dsBase.Tables("CtaBanco").Rows.Count > 0 Then
                         If Not IsNothing(dgvCtaBanco.CurrentRow) Then
-                            ' Removing a bound grid row deletes its DataRow, so the Update that
-                            ' follows sends a DELETE for it.
-                            dgvCtaBanco.Rows.Remove(dgvCtaBanco.CurrentRow)
+                            ' The row's DataRow is deleted, so the Update that follows sends a
+                            ' DELETE for it.
+                            CType(dgvCtaBanco.CurrentRow.DataBoundItem, DataRowView).Delete()
                             daCtaBanco.Update(dsBase, "CtaBanco")
                         End If
                     End If
@@ -524,6 +524,10 @@ Public Class frmFraFichaEmpresa
                 dsBase.Tables("CtaBanco").Rows.Add(myRegistro)
                 daCtaBanco.Update(dsBase, "CtaBanco")
                 myRegistro = Nothing
+                mCtaBancoNew = False
+                ' Refilled to read back the CtaBanco_Id the database gave the new row.
+                dsBase.Tables("CtaBanco").Rows.Clear()
+                daCtaBanco.Fill(dsBase, "CtaBanco")
             Else
                 ' The grid row index is used as the table row index; this holds only while the
                 ' grid shows rows in table order, which is why column sorting is turned off at
