@@ -1076,6 +1076,18 @@ Public Class frmFraFichaClientes
     End Sub
 
     Private Sub btnListCoIng_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnListCoIng.Click
+
+        ' The accounts have no list of their own: their window is the picker, and regCoIng holds
+        ' the chosen account.
+        frmFraFichaCoIng.Tag = "Salir"
+        frmFraFichaCoIng.ShowDialog()
+        If SelectItem Then
+            SelectItem = False
+            mFichaChange = True
+            regCli.CoIng_Id = regCoIng.CoIng_Id
+            txtCoIng.Text = regCoIng.Nombre
+        End If
+
     End Sub
 
 

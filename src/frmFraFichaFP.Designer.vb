@@ -1,0 +1,375 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmFraFichaFP
+    Inherits System.Windows.Forms.Form
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    'NOTA: el Diseñador de Windows Forms necesita el siguiente procedimiento
+    'Se puede modificar usando el Diseñador de Windows Forms.  
+    'No lo modifique con el editor de código.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.txtFicha = New System.Windows.Forms.TextBox()
+        Me.mnuFichaSiguiente = New System.Windows.Forms.ToolStripButton()
+        Me.mnuFichaSalir = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.mnuFichaInicio = New System.Windows.Forms.ToolStripButton()
+        Me.mnuFichaAnterior = New System.Windows.Forms.ToolStripButton()
+        Me.mnuFichaUltimo = New System.Windows.Forms.ToolStripButton()
+        Me.mnuFichaNuevo = New System.Windows.Forms.ToolStripButton()
+        Me.mnuFichaGuardar = New System.Windows.Forms.ToolStripButton()
+        Me.mnuFichaEliminar = New System.Windows.Forms.ToolStripButton()
+        Me.mnuFichaAceptar = New System.Windows.Forms.ToolStripButton()
+        Me.TabControl1 = New System.Windows.Forms.TabControl()
+        Me.TabPage1 = New System.Windows.Forms.TabPage()
+        Me.pnlFind = New System.Windows.Forms.Panel()
+        Me.lblFind = New System.Windows.Forms.Label()
+        Me.txtFind = New System.Windows.Forms.TextBox()
+        Me.dgvList = New System.Windows.Forms.DataGridView()
+        Me.TabPage2 = New System.Windows.Forms.TabPage()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.txtNombre = New System.Windows.Forms.TextBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.txtPlazos = New System.Windows.Forms.TextBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.txtPDias = New System.Windows.Forms.TextBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.txtMDias = New System.Windows.Forms.TextBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.cboDM = New System.Windows.Forms.ComboBox()
+        Me.ToolStrip1.SuspendLayout()
+        Me.TabControl1.SuspendLayout()
+        Me.TabPage1.SuspendLayout()
+        Me.pnlFind.SuspendLayout()
+        CType(Me.dgvList, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabPage2.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'txtFicha
+        '
+        Me.txtFicha.Location = New System.Drawing.Point(116, 39)
+        Me.txtFicha.Name = "txtFicha"
+        Me.txtFicha.Size = New System.Drawing.Size(180, 20)
+        Me.txtFicha.TabIndex = 15
+        Me.txtFicha.TabStop = False
+        '
+        'mnuFichaSiguiente
+        '
+        Me.mnuFichaSiguiente.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaSiguiente.Image = Global.MDIFra.My.Resources.Resources.b_dch_24t
+        Me.mnuFichaSiguiente.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaSiguiente.Name = "mnuFichaSiguiente"
+        Me.mnuFichaSiguiente.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaSiguiente.Text = "Siguiente"
+        '
+        'mnuFichaSalir
+        '
+        Me.mnuFichaSalir.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaSalir.Image = Global.MDIFra.My.Resources.Resources.salirN_24t
+        Me.mnuFichaSalir.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaSalir.Name = "mnuFichaSalir"
+        Me.mnuFichaSalir.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaSalir.Text = "Salir"
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.ToolStrip1.ImageScalingSize = New System.Drawing.Size(24, 22)
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFichaInicio, Me.mnuFichaAnterior, Me.mnuFichaSiguiente, Me.mnuFichaUltimo, Me.mnuFichaNuevo, Me.mnuFichaGuardar, Me.mnuFichaEliminar, Me.mnuFichaAceptar, Me.mnuFichaSalir})
+        Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.Size = New System.Drawing.Size(323, 29)
+        Me.ToolStrip1.TabIndex = 16
+        Me.ToolStrip1.TabStop = True
+        Me.ToolStrip1.Text = "ToolStrip1"
+        '
+        'mnuFichaInicio
+        '
+        Me.mnuFichaInicio.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaInicio.Image = Global.MDIFra.My.Resources.Resources.b_dizq_24t
+        Me.mnuFichaInicio.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaInicio.Name = "mnuFichaInicio"
+        Me.mnuFichaInicio.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaInicio.Text = "Inicio"
+        '
+        'mnuFichaAnterior
+        '
+        Me.mnuFichaAnterior.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaAnterior.Image = Global.MDIFra.My.Resources.Resources.b_izq_24t
+        Me.mnuFichaAnterior.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaAnterior.Name = "mnuFichaAnterior"
+        Me.mnuFichaAnterior.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaAnterior.Text = "Anterior"
+        '
+        'mnuFichaUltimo
+        '
+        Me.mnuFichaUltimo.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaUltimo.Image = Global.MDIFra.My.Resources.Resources.b_ddch_24t
+        Me.mnuFichaUltimo.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaUltimo.Name = "mnuFichaUltimo"
+        Me.mnuFichaUltimo.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaUltimo.Text = "Ultimo"
+        '
+        'mnuFichaNuevo
+        '
+        Me.mnuFichaNuevo.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaNuevo.Image = Global.MDIFra.My.Resources.Resources.nuevoN_24t
+        Me.mnuFichaNuevo.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaNuevo.Name = "mnuFichaNuevo"
+        Me.mnuFichaNuevo.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaNuevo.Text = "Nuevo"
+        '
+        'mnuFichaGuardar
+        '
+        Me.mnuFichaGuardar.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaGuardar.Image = Global.MDIFra.My.Resources.Resources.grabarN_24t
+        Me.mnuFichaGuardar.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaGuardar.Name = "mnuFichaGuardar"
+        Me.mnuFichaGuardar.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaGuardar.Text = "Guardar"
+        '
+        'mnuFichaEliminar
+        '
+        Me.mnuFichaEliminar.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaEliminar.Image = Global.MDIFra.My.Resources.Resources.eliminarN_24t
+        Me.mnuFichaEliminar.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaEliminar.Name = "mnuFichaEliminar"
+        Me.mnuFichaEliminar.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaEliminar.Text = "Eliminar"
+        '
+        'mnuFichaAceptar
+        '
+        Me.mnuFichaAceptar.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.mnuFichaAceptar.Image = Global.MDIFra.My.Resources.Resources.Aceptar_24t
+        Me.mnuFichaAceptar.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.mnuFichaAceptar.Name = "mnuFichaAceptar"
+        Me.mnuFichaAceptar.Size = New System.Drawing.Size(28, 26)
+        Me.mnuFichaAceptar.Text = "Aceptar"
+        '
+        'TabControl1
+        '
+        Me.TabControl1.Controls.Add(Me.TabPage1)
+        Me.TabControl1.Controls.Add(Me.TabPage2)
+        Me.TabControl1.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.TabControl1.Location = New System.Drawing.Point(0, 55)
+        Me.TabControl1.Multiline = True
+        Me.TabControl1.Name = "TabControl1"
+        Me.TabControl1.SelectedIndex = 0
+        Me.TabControl1.Size = New System.Drawing.Size(323, 316)
+        Me.TabControl1.TabIndex = 14
+        '
+        'TabPage1
+        '
+        Me.TabPage1.Controls.Add(Me.pnlFind)
+        Me.TabPage1.Controls.Add(Me.dgvList)
+        Me.TabPage1.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage1.Name = "TabPage1"
+        Me.TabPage1.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage1.Size = New System.Drawing.Size(315, 290)
+        Me.TabPage1.TabIndex = 0
+        Me.TabPage1.Text = "Listado"
+        Me.TabPage1.UseVisualStyleBackColor = True
+        '
+        'pnlFind
+        '
+        Me.pnlFind.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pnlFind.Controls.Add(Me.lblFind)
+        Me.pnlFind.Controls.Add(Me.txtFind)
+        Me.pnlFind.Location = New System.Drawing.Point(37, 110)
+        Me.pnlFind.Name = "pnlFind"
+        Me.pnlFind.Size = New System.Drawing.Size(239, 72)
+        Me.pnlFind.TabIndex = 11
+        '
+        'lblFind
+        '
+        Me.lblFind.Location = New System.Drawing.Point(31, 4)
+        Me.lblFind.Name = "lblFind"
+        Me.lblFind.Size = New System.Drawing.Size(183, 23)
+        Me.lblFind.TabIndex = 1
+        Me.lblFind.Text = "Buscar :"
+        Me.lblFind.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'txtFind
+        '
+        Me.txtFind.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtFind.Location = New System.Drawing.Point(24, 34)
+        Me.txtFind.Name = "txtFind"
+        Me.txtFind.Size = New System.Drawing.Size(190, 20)
+        Me.txtFind.TabIndex = 0
+        '
+        'dgvList
+        '
+        Me.dgvList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvList.Location = New System.Drawing.Point(22, 30)
+        Me.dgvList.Name = "dgvList"
+        Me.dgvList.Size = New System.Drawing.Size(270, 238)
+        Me.dgvList.TabIndex = 0
+        '
+        'TabPage2
+        '
+        Me.TabPage2.Controls.Add(Me.Label1)
+        Me.TabPage2.Controls.Add(Me.txtNombre)
+        Me.TabPage2.Controls.Add(Me.Label2)
+        Me.TabPage2.Controls.Add(Me.txtPlazos)
+        Me.TabPage2.Controls.Add(Me.Label3)
+        Me.TabPage2.Controls.Add(Me.txtPDias)
+        Me.TabPage2.Controls.Add(Me.Label4)
+        Me.TabPage2.Controls.Add(Me.txtMDias)
+        Me.TabPage2.Controls.Add(Me.Label5)
+        Me.TabPage2.Controls.Add(Me.cboDM)
+        Me.TabPage2.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage2.Name = "TabPage2"
+        Me.TabPage2.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage2.Size = New System.Drawing.Size(315, 290)
+        Me.TabPage2.TabIndex = 1
+        Me.TabPage2.Text = "Forma de Pago"
+        Me.TabPage2.UseVisualStyleBackColor = True
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(32, 20)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(100, 23)
+        Me.Label1.TabIndex = 10
+        Me.Label1.Text = "Nombre"
+        '
+        'txtNombre
+        '
+        Me.txtNombre.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtNombre.Location = New System.Drawing.Point(35, 46)
+        Me.txtNombre.Name = "txtNombre"
+        Me.txtNombre.Size = New System.Drawing.Size(220, 20)
+        Me.txtNombre.TabIndex = 0
+        '
+        'Label2
+        '
+        Me.Label2.Location = New System.Drawing.Point(32, 85)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(150, 23)
+        Me.Label2.TabIndex = 11
+        Me.Label2.Text = "Número de Plazos"
+        '
+        'txtPlazos
+        '
+        Me.txtPlazos.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtPlazos.Location = New System.Drawing.Point(35, 111)
+        Me.txtPlazos.Name = "txtPlazos"
+        Me.txtPlazos.Size = New System.Drawing.Size(60, 20)
+        Me.txtPlazos.TabIndex = 1
+        '
+        'Label3
+        '
+        Me.Label3.Location = New System.Drawing.Point(32, 150)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(150, 23)
+        Me.Label3.TabIndex = 12
+        Me.Label3.Text = "Primer Vencimiento"
+        '
+        'txtPDias
+        '
+        Me.txtPDias.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtPDias.Location = New System.Drawing.Point(35, 176)
+        Me.txtPDias.Name = "txtPDias"
+        Me.txtPDias.Size = New System.Drawing.Size(60, 20)
+        Me.txtPDias.TabIndex = 2
+        '
+        'Label4
+        '
+        Me.Label4.Location = New System.Drawing.Point(32, 215)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(150, 23)
+        Me.Label4.TabIndex = 13
+        Me.Label4.Text = "Entre Vencimientos"
+        '
+        'txtMDias
+        '
+        Me.txtMDias.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txtMDias.Location = New System.Drawing.Point(35, 241)
+        Me.txtMDias.Name = "txtMDias"
+        Me.txtMDias.Size = New System.Drawing.Size(60, 20)
+        Me.txtMDias.TabIndex = 3
+        '
+        'Label5
+        '
+        Me.Label5.Location = New System.Drawing.Point(180, 150)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(120, 23)
+        Me.Label5.TabIndex = 14
+        Me.Label5.Text = "Días (D) / Meses (M)"
+        '
+        'cboDM
+        '
+        Me.cboDM.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboDM.FormattingEnabled = True
+        Me.cboDM.Items.AddRange(New Object() {"D", "M"})
+        Me.cboDM.Location = New System.Drawing.Point(183, 176)
+        Me.cboDM.Name = "cboDM"
+        Me.cboDM.Size = New System.Drawing.Size(60, 21)
+        Me.cboDM.TabIndex = 4
+        '
+        'frmFraFichaFP
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(323, 371)
+        Me.Controls.Add(Me.txtFicha)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.Controls.Add(Me.TabControl1)
+        Me.Name = "frmFraFichaFP"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Formas de Pago"
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        Me.TabControl1.ResumeLayout(False)
+        Me.TabPage1.ResumeLayout(False)
+        Me.pnlFind.ResumeLayout(False)
+        Me.pnlFind.PerformLayout()
+        CType(Me.dgvList, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabPage2.ResumeLayout(False)
+        Me.TabPage2.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents txtFicha As System.Windows.Forms.TextBox
+    Friend WithEvents mnuFichaSiguiente As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFichaSalir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents mnuFichaInicio As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFichaAnterior As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFichaUltimo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFichaNuevo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFichaGuardar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFichaEliminar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFichaAceptar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents pnlFind As System.Windows.Forms.Panel
+    Friend WithEvents lblFind As System.Windows.Forms.Label
+    Friend WithEvents txtFind As System.Windows.Forms.TextBox
+    Friend WithEvents dgvList As System.Windows.Forms.DataGridView
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtNombre As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtPlazos As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txtPDias As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txtMDias As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cboDM As System.Windows.Forms.ComboBox
+End Class
