@@ -1,9 +1,7 @@
 -- Esquema de la base de datos de MDIFra (MySQL / MariaDB, InnoDB).
 -- Sin claves ajenas: Inicializar Ficheros vacia las tablas con TRUNCATE.
--- La Empresa de ejemplo la crea AbrirBaseDatos al conectar. Aqui van las filas que el programa da
--- por hechas y nunca crea (RIva 1-3, EstRec 1) y sus filas internas (Iva Exento, FP Contado, ...),
--- con Bloq = 1 como las que las fichas no dejan modificar ni eliminar; AbrirBaseDatos las encuentra
--- por su nombre.
+-- Las filas por defecto (Empresa, Iva Exento, FP Contado, ...) las crea AbrirBaseDatos al conectar;
+-- aqui solo van las que el programa da por hechas y nunca crea (RIva 1-3, EstRec 1).
 
 CREATE TABLE Empresa (
   Emp_Id INT AUTO_INCREMENT PRIMARY KEY,
@@ -165,9 +163,3 @@ CREATE TABLE LAmort (
 
 INSERT INTO RIva (RIva_Id, Nombre) VALUES (1, 'Normal'), (2, 'Recargo de Equivalencia'), (3, 'Exento');
 INSERT INTO EstRec (ER_Id, Nombre) VALUES (1, 'Pendiente');
-INSERT INTO Iva (Iva_Id, Nombre, Iva, Rec, Bloq) VALUES (1, 'Exento', 0, 0, 1);
-INSERT INTO FP (FP_Id, Nombre, Plazos, PDias, MDias, DM, Bloq) VALUES (1, 'Contado', 1, 0, 0, 'D', 1);
-INSERT INTO CoIngresos (CoIng_Id, Nombre, Bloq) VALUES (1, 'Venta de Mercaderias', 1);
-INSERT INTO CoGastos (CoGas_Id, Nombre, Bloq) VALUES (1, 'Compras de Mercaderias', 1);
-INSERT INTO Familias (Fam_Id, Nombre, Bloq) VALUES (1, 'TEXT', 1);
-INSERT INTO Productos (Prod_Id, Codigo, Nombre, Unidades, Precio, Dto, Iva_Id, Fam_Id, Bloq) VALUES (1, 'TXT000000', 'TEXTO', 0, 0, 0, 1, 1, 1);

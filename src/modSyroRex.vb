@@ -846,6 +846,9 @@ Module modSyroRex
                 ' para que se cargue en el  NumDef
                 If dSet.Tables("Iva").Rows.Count = 0 Then
                     datRow = dSet.Tables("Iva").NewRow()
+                    ' The default rows are internal (Bloq): the record windows neither change nor
+                    ' delete them.
+                    datRow.Item("Bloq") = True
                     datRow.Item("Nombre") = "Exento"
                     datRow.Item("Iva") = 0
                     datRow.Item("Rec") = 0
@@ -913,6 +916,7 @@ Module modSyroRex
                 'Si no hay datos, Creamos Una fra Contado
                 If dSet.Tables("FP").Rows.Count = 0 Then
                     datRow = dSet.Tables("FP").NewRow()
+                    datRow.Item("Bloq") = True
                     datRow.Item("Nombre") = "Contado"
                     ' One instalment due on the invoice date: PDias 0 with DM "D", the DateAdd
                     ' interval for days.
@@ -958,6 +962,7 @@ Module modSyroRex
                 'Si no hay datos, Creamos el concepto por defecto
                 If dSet.Tables("CoIngresos").Rows.Count = 0 Then
                     datRow = dSet.Tables("CoIngresos").NewRow()
+                    datRow.Item("Bloq") = True
                     datRow.Item("Nombre") = "Venta de Mercaderias"
                     dSet.Tables("CoIngresos").Rows.Add(datRow)
                     dAd.Update(dSet, "CoIngresos")
@@ -994,6 +999,7 @@ Module modSyroRex
                 'Si no hay datos, Creamos el concepto por defecto
                 If dSet.Tables("CoGastos").Rows.Count = 0 Then
                     datRow = dSet.Tables("CoGastos").NewRow()
+                    datRow.Item("Bloq") = True
                     datRow.Item("Nombre") = "Compras de Mercaderias"
                     dSet.Tables("CoGastos").Rows.Add(datRow)
                     dAd.Update(dSet, "CoGastos")
@@ -1029,6 +1035,7 @@ Module modSyroRex
                 'Si no hay datos, Creamos Una Familia TEXT
                 If dSet.Tables("Familias").Rows.Count = 0 Then
                     datRow = dSet.Tables("Familias").NewRow()
+                    datRow.Item("Bloq") = True
                     datRow.Item("Nombre") = "TEXT"
                     dSet.Tables("Familias").Rows.Add(datRow)
                     dAd.Update(dSet, "Familias")
@@ -1067,6 +1074,7 @@ Module modSyroRex
                 dAd.Fill(dSet, "Productos")
                 If dSet.Tables("Productos").Rows.Count = 0 Then
                     datRow = dSet.Tables("Productos").NewRow()
+                    datRow.Item("Bloq") = True
                     datRow.Item("Codigo") = "TXT000000"
                     datRow.Item("Fam_Id") = regFamdef.Fam_Id
                     datRow.Item("Nombre") = "TEXTO"
