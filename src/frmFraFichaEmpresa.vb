@@ -525,9 +525,11 @@ Public Class frmFraFichaEmpresa
                 daCtaBanco.Update(dsBase, "CtaBanco")
                 myRegistro = Nothing
                 mCtaBancoNew = False
-                ' Refilled to read back the CtaBanco_Id the database gave the new row.
+                ' Refilled to read back the CtaBanco_Id the database gave the new row, which comes
+                ' last and is made current, so a further Guardar updates the account shown.
                 dsBase.Tables("CtaBanco").Rows.Clear()
                 daCtaBanco.Fill(dsBase, "CtaBanco")
+                dgvCtaBanco.CurrentCell = dgvCtaBanco.Item("Banco", dgvCtaBanco.RowCount - 1)
             Else
                 ' The grid row index is used as the table row index; this holds only while the
                 ' grid shows rows in table order, which is why column sorting is turned off at

@@ -311,6 +311,7 @@ Public Class frmFraFichaIVA
         Try
             Me.Cursor = Cursors.WaitCursor
 
+            'En la tabla van los Double leidos: regIva los guarda en Single (5,2 seria 5,1999998)
             regIva.Nombre = txtNombre.Text
             regIva.Iva = ValCDbl(txtIva.Text)
             regIva.Rec = ValCDbl(txtRec.Text)
@@ -319,16 +320,16 @@ Public Class frmFraFichaIVA
                 ' grabar tabla Iva
                 rowView = dsBase.Tables("Iva").DefaultView.AddNew
                 rowView("Nombre") = regIva.Nombre
-                rowView("Iva") = regIva.Iva
-                rowView("Rec") = regIva.Rec
+                rowView("Iva") = ValCDbl(txtIva.Text)
+                rowView("Rec") = ValCDbl(txtRec.Text)
                 rowView("Bloq") = False
                 rowView.EndEdit()
             Else
                 rowView = dsBase.Tables("Iva").DefaultView(dgvList.CurrentCell.RowIndex)
                 rowView.BeginEdit()
                 rowView("Nombre") = regIva.Nombre
-                rowView("Iva") = regIva.Iva
-                rowView("Rec") = regIva.Rec
+                rowView("Iva") = ValCDbl(txtIva.Text)
+                rowView("Rec") = ValCDbl(txtRec.Text)
                 rowView.EndEdit()
             End If
             rowView = Nothing

@@ -384,7 +384,7 @@ Public Class frmFraFichaProductos
             rowView("Nombre") = regProd.Nombre
             rowView("Fam_Id") = regProd.Fam_Id
             rowView("Iva_Id") = regProd.Iva_Id
-            rowView("Unidades") = regProd.Unidades
+            rowView("Unidades") = ValCDbl(txtUnidades.Text)
             rowView("Precio") = regProd.Precio
             rowView("Dto") = regProd.Dto
             rowView.EndEdit()

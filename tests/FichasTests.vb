@@ -245,6 +245,7 @@ Public Class FichasTests
         Dim tipo = LIva.Single(Function(i) i.Nombre = "General")
         Assert.Equal(CLng(Db.Valor("SELECT Iva_Id FROM Iva WHERE Nombre = 'General'")), tipo.Iva_Id)
         Assert.Equal({22.0F, 5.2F}, {tipo.Iva, tipo.Rec})
+        Assert.Equal("5,2", CStr(Db.Valor("SELECT Rec FROM Iva WHERE Nombre = 'General'")))
     End Sub
 
     <Fact>
