@@ -14,8 +14,12 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.cons
 cd tests/bin/Debug/net48
 log=$(mktemp /tmp/mdifra-tests.XXXXXX.log)
 set +e
-LANG=es_ES.UTF-8 MONO_IOMAP=all mono "$runner" MDIFra.Tests.dll -parallel none -noshadow "$@" | tee "$log"
-rc=${PIPESTATUS[0]}
+for try in 1 2; do
+  LANG=es_ES.UTF-8 MONO_IOMAP=all mono "$runner" MDIFra.Tests.dll -parallel none -noshadow "$@" | tee "$log"
+  rc=${PIPESTATUS[0]}
+  # Mono a veces no abre la pantalla al arrancar: se repite una vez
+  grep -aq "Could not open display" "$log" || break
+done
 set -e
 line=$(grep -aE "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" "$log" | tail -1)
 total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
