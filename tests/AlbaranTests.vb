@@ -55,21 +55,19 @@ Public Class AlbaranTests
                                            End Sub)
     End Sub
 
-    ''' <summary>Hace de la ficha de productos (aun sin ventana): deja regProd y SelectItem y cierra.</summary>
-    Private Sub ElegirProducto(ByVal prodId As Integer)
-        Dim t = Db.Tabla("SELECT Productos.*, Familias.Nombre AS FNombre, Iva.Iva AS PIva FROM Productos INNER JOIN Familias ON Productos.Fam_Id = Familias.Fam_Id INNER JOIN Iva ON Iva.Iva_Id = Productos.Iva_Id WHERE Prod_Id = @p0", prodId).Rows(0)
+    ''' <summary>El producto se elige en su ficha (Tag "Salir"): la fila del nombre y Aceptar.</summary>
+    Private Sub ElegirProducto(ByVal nombre As String)
         Ui.AlAbrir(Of frmFraFichaProductos)(Sub(f)
-                                                regProd.Prod_Id = t("Prod_Id") : regProd.Codigo = t("Codigo") : regProd.Nombre = t("Nombre")
-                                                regProd.Unidades = t("Unidades") : regProd.Precio = t("Precio") : regProd.Dto = t("Dto")
-                                                regProd.Iva_Id = t("Iva_Id") : regProd.Iva = t("PIva") : regProd.Fam_Id = t("Fam_Id") : regProd.FNombre = t("FNombre")
-                                                SelectItem = True
-                                                f.Close()
+                                                For Each fila As DataGridViewRow In f.dgvList.Rows
+                                                    If CStr(fila.Cells("Nombre").Value) = nombre Then f.dgvList.CurrentCell = fila.Cells("Nombre")
+                                                Next
+                                                Pulsar(f.ToolStrip1, "Aceptar")
                                             End Sub)
     End Sub
 
     ''' <summary>Elige un producto para la fila con "Listado Productos" y teclea sus unidades.</summary>
-    Private Sub Linea(ByVal f As frmFraAlbaran, ByVal fila As Integer, ByVal prodId As Integer, ByVal unidades As String)
-        ElegirProducto(prodId)
+    Private Sub Linea(ByVal f As frmFraAlbaran, ByVal fila As Integer, ByVal producto As String, ByVal unidades As String)
+        ElegirProducto(producto)
         Ui.Run(Sub()
                    f.dgvDetalles.CurrentCell = f.dgvDetalles("Concepto", fila)
                    Pulsar(f.ToolStrip2, "Listado Productos")
@@ -118,8 +116,8 @@ Public Class AlbaranTests
         Assert.Equal(15, Ui.Run(Function() f.dgvDetalles.Columns.Count))
         ElegirCliente("CLI000001")
         Ui.Run(Sub() f.btnListClientes.PerformClick())
-        Linea(f, 0, 2, "3")
-        Linea(f, 1, 3, "4")
+        Linea(f, 0, "Tornillos", "3")
+        Linea(f, 1, "Tuercas", "4")
         Assert.Equal("39,00", Ui.Run(Function() f.lblBaseImponible.Text))
         Ui.Run(Sub() Pulsar(f.ToolStrip1, "Guardar"))
 
@@ -245,7 +243,7 @@ Public Class AlbaranTests
         Assert.Equal(Fecha(2).ToString("dd/MM/yyyy"), Ui.Run(Function() f.txtFechaAlb.Text))
         ElegirCliente("CLI000001")
         Ui.Run(Sub() f.btnListClientes.PerformClick())
-        Linea(f, 0, 2, "1")
+        Linea(f, 0, "Tornillos", "1")
         Ui.Run(Sub()
                    f.txtNumAlb.Text = "2"
                    Pulsar(f.ToolStrip1, "Guardar")
