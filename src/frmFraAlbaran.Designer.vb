@@ -258,19 +258,19 @@ Partial Class frmFraAlbaran
         'lblNumFra
         '
         Me.lblNumFra.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblNumFra.Location = New System.Drawing.Point(980, 40)
+        Me.lblNumFra.Location = New System.Drawing.Point(12, 108)
         Me.lblNumFra.Name = "lblNumFra"
-        Me.lblNumFra.Size = New System.Drawing.Size(240, 20)
+        Me.lblNumFra.Size = New System.Drawing.Size(500, 20)
         Me.lblNumFra.TabIndex = 2
         '
         'TabControl1
         '
         Me.TabControl1.Controls.Add(Me.TabPage1)
         Me.TabControl1.Controls.Add(Me.TabPage2)
-        Me.TabControl1.Location = New System.Drawing.Point(12, 110)
+        Me.TabControl1.Location = New System.Drawing.Point(12, 130)
         Me.TabControl1.Name = "TabControl1"
         Me.TabControl1.SelectedIndex = 0
-        Me.TabControl1.Size = New System.Drawing.Size(960, 400)
+        Me.TabControl1.Size = New System.Drawing.Size(960, 380)
         Me.TabControl1.TabIndex = 3
         '
         'TabPage1
@@ -279,7 +279,7 @@ Partial Class frmFraAlbaran
         Me.TabPage1.Controls.Add(Me.ToolStrip2)
         Me.TabPage1.Location = New System.Drawing.Point(4, 22)
         Me.TabPage1.Name = "TabPage1"
-        Me.TabPage1.Size = New System.Drawing.Size(952, 374)
+        Me.TabPage1.Size = New System.Drawing.Size(952, 354)
         Me.TabPage1.TabIndex = 0
         Me.TabPage1.Text = "Detalle"
         Me.TabPage1.UseVisualStyleBackColor = True
@@ -289,7 +289,7 @@ Partial Class frmFraAlbaran
         Me.dgvDetalles.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgvDetalles.Location = New System.Drawing.Point(3, 3)
         Me.dgvDetalles.Name = "dgvDetalles"
-        Me.dgvDetalles.Size = New System.Drawing.Size(910, 366)
+        Me.dgvDetalles.Size = New System.Drawing.Size(910, 346)
         Me.dgvDetalles.TabIndex = 0
         '
         'ToolStrip2
@@ -371,7 +371,7 @@ Partial Class frmFraAlbaran
         Me.TabPage2.Controls.Add(Me.txtObservFactura)
         Me.TabPage2.Location = New System.Drawing.Point(4, 22)
         Me.TabPage2.Name = "TabPage2"
-        Me.TabPage2.Size = New System.Drawing.Size(952, 374)
+        Me.TabPage2.Size = New System.Drawing.Size(952, 354)
         Me.TabPage2.TabIndex = 1
         Me.TabPage2.Text = "Forma de Pago y Observaciones"
         Me.TabPage2.UseVisualStyleBackColor = True
