@@ -1,0 +1,83 @@
+''' <summary>Herramientas > Inicializar Ficheros: cada grupo vacia sus tablas marcadas y deja las filas Bloq.</summary>
+<Collection("Programa")>
+Public Class IniFicherosTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Db.Cerrar()
+    End Sub
+
+    ''' <summary>Abre la ventana desde el menu, marca todas las casillas del grupo, pulsa su boton (Si) y sale.</summary>
+    Private Sub Inicializar(ByVal grupo As Func(Of frmFraIniFicheros, GroupBox), ByVal boton As Func(Of frmFraIniFicheros, Button))
+        Ui.AlAbrir(Of frmFraIniFicheros)(Sub(f)
+                                             For Each c In grupo(f).Controls.OfType(Of CheckBox)()
+                                                 c.Checked = True
+                                             Next
+                                             Ui.Respuestas.Enqueue(DialogResult.Yes)
+                                             boton(f).PerformClick()
+                                             f.btnSalir.PerformClick()
+                                         End Sub)
+        Ui.Mensajes.Clear()
+        Ui.Run(Sub() Global.MDIFra.My.MyProject.Forms.MDIFra.mnuHerrIniFicheros.PerformClick())
+        ' Solo la confirmacion: ni error ni "No hay Ficheros seleccionados"
+        Assert.Equal({"¿Está seguro de borrar los datos de los Ficheros seleccionados?"}, Ui.Mensajes.ToArray())
+    End Sub
+
+    Private Function Nombres(ByVal tabla As String) As String
+        Return String.Join(",", Db.Tabla("SELECT Nombre FROM " & tabla & " ORDER BY 1").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
+    End Function
+
+    <Fact>
+    Public Sub GeneralesBorraLosNoBloqueadosYDejaLosBloqueadosYLosPorDefecto()
+        Db.Arrancar()
+        For Each t In {"Iva (Nombre, Iva, Rec, Bloq) VALUES ('General', 21, 5.2, 0), ('Super', 4, 0.5, 1)",
+                       "FP (Nombre, Plazos, PDias, MDias, DM, Bloq) VALUES ('Giro', 1, 30, 0, 'D', 0), ('Recibo', 2, 30, 30, 'D', 1)",
+                       "CoIngresos (Nombre, Bloq) VALUES ('Servicios', 0), ('Alquileres', 1)",
+                       "CoGastos (Nombre, Bloq) VALUES ('Suministros', 0), ('Seguros', 1)"}
+            Db.Exec("INSERT INTO " & t)
+        Next
+        Inicializar(Function(f) f.grpBase, Function(f) f.btnBorrarFGenerales)
+        Assert.Equal("Exento,Super", Nombres("Iva"))
+        Assert.Equal("Contado,Recibo", Nombres("FP"))
+        Assert.Equal("Alquileres,Venta de Mercaderias", Nombres("CoIngresos"))
+        Assert.Equal("Compras de Mercaderias,Seguros", Nombres("CoGastos"))
+    End Sub
+
+    <Fact>
+    Public Sub EmpresaVaciaClientesYProductosDejaLosPorDefectoYTrasReconectarSeCreaUnCliente()
+        Db.Arrancar()
+        Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Nombre) VALUES ('000000001', 'Uno', 'Uno'), ('000000002', 'Dos', 'Dos')")
+        Db.Exec("INSERT INTO Proveedores (Codigo, Nombre) VALUES ('000000001', 'Prov')")
+        Db.Exec("INSERT INTO Familias (Nombre, Bloq) VALUES ('Tornillos', 0)")
+        Db.Exec("INSERT INTO Productos (Codigo, Nombre, Unidades, Precio, Dto, Iva_Id, Fam_Id, Bloq) VALUES ('TOR000001', 'Tornillo', 1, 2, 0, 1, 2, 0)")
+        Db.Exec("INSERT INTO CFra (Nombre, Doc) VALUES ('Navidad', 'F')")
+        Db.Exec("INSERT INTO CDFra (CFra_Id, Linea, Fam_Id, Prod_Id, Concepto, Iva_Id) VALUES (1, 1, 1, 1, 'Felices fiestas', 1)")
+        Db.Exec("INSERT INTO Inmov (Codigo, Nombre) VALUES ('INM000001', 'Furgoneta')")
+        Db.Exec("INSERT INTO LAmort (Inmov_Id, Importe) VALUES (1, 100)")
+        Inicializar(Function(f) f.grpEmpresa, Function(f) f.btnBorrarFEmpresa)
+        For Each t In {"Clientes", "Proveedores", "CFra", "CDFra", "Inmov", "LAmort"}
+            Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM " & t)))
+        Next
+        Assert.Equal("TEXTO", Nombres("Productos"))
+        Assert.Equal("TEXT", Nombres("Familias"))
+    End Sub
+
+    <Fact>
+    Public Sub TemporalesVaciaFacturasAlbaranesLineasRecibosYLibrosYDejaLosClientes()
+        Db.Arrancar()
+        Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Nombre) VALUES ('000000001', 'Uno', 'Uno')")
+        Db.Exec("INSERT INTO Albaranes (Numero, Fecha, Cl_Id, FraNum) VALUES (1, '2024-01-10', 1, 1)")
+        Db.Exec("INSERT INTO Facturas (Numero, Fecha, Cl_Id) VALUES (1, '2024-01-10', 1)")
+        Db.Exec("INSERT INTO Detalles (LineaAlb, LineaFra, Concepto, Fra_Id, Alb_Id) VALUES (1, 1, 'Linea', 1, 1)")
+        Db.Exec("INSERT INTO Recibos (Numero, Cl_Id, Fra_Id, Importe) VALUES ('FRA 0001', 1, 1, 10)")
+        Db.Exec("INSERT INTO LibIngresos (Numero, Cl_Id) VALUES ('1', 1)")
+        Db.Exec("INSERT INTO LIIva (LibIng_Id, Iva_Id) VALUES (1, 1)")
+        Db.Exec("INSERT INTO LibGastos (Numero, Pr_Id) VALUES ('1', 1)")
+        Db.Exec("INSERT INTO LGIva (LibGas_Id, Iva_Id) VALUES (1, 1)")
+        Inicializar(Function(f) f.grpTemporales, Function(f) f.btnBorrarFTemporales)
+        For Each t In {"Albaranes", "Facturas", "Detalles", "Recibos", "LibIngresos", "LIIva", "LibGastos", "LGIva"}
+            Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM " & t)))
+        Next
+        Assert.Equal("Uno", Nombres("Clientes"))
+    End Sub
+End Class
