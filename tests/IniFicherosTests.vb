@@ -23,6 +23,18 @@ Public Class IniFicherosTests
         Assert.Equal({"¿Está seguro de borrar los datos de los Ficheros seleccionados?"}, Ui.Mensajes.ToArray())
     End Sub
 
+    ''' <summary>Herramientas > Configurar Aplicacion: la conexion de nuevo (AbrirBaseDatos).</summary>
+    Private Sub Reconectar()
+        Ui.AlAbrir(Of frmFraConfig)(Sub(f)
+                                        f.txtCodigo.Text = Db.Codigo
+                                        f.txtBaseDatos.Text = "BD01"
+                                        f.txtUsuario.Text = "mdifra"
+                                        f.txtContraseña.Text = "cd1234"
+                                        f.btnAceptar.PerformClick()
+                                    End Sub)
+        Ui.Run(Sub() Global.MDIFra.My.MyProject.Forms.MDIFra.mnuHerrConfig.PerformClick())
+    End Sub
+
     Private Function Nombres(ByVal tabla As String) As String
         Return String.Join(",", Db.Tabla("SELECT Nombre FROM " & tabla & " ORDER BY 1").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
     End Function
@@ -60,6 +72,17 @@ Public Class IniFicherosTests
         Next
         Assert.Equal("TEXTO", Nombres("Productos"))
         Assert.Equal("TEXT", Nombres("Familias"))
+
+        ' Con la base vaciada y la conexion de nuevo, se hace una campaña con una linea de texto
+        Reconectar()
+        CampanasTests.EnCampañas(Sub(f)
+                                     CampanasTests.Pulsar(f.mnuFichaNuevo)
+                                     f.txtNombre.Text = "Nueva"
+                                     CampanasTests.Escribir(f.dgvDetalles, "Concepto", 0, "Texto")
+                                     Ui.Respuestas.Enqueue(DialogResult.Yes)
+                                     CampanasTests.Pulsar(f.mnuFichaGuardar)
+                                 End Sub)
+        Assert.Equal("1 Nueva 1 TEXTO", String.Join(" ", Db.Tabla("SELECT CFra.CFra_Id, CFra.Nombre, CDFra.Linea, Productos.Nombre FROM CFra INNER JOIN CDFra ON CFra.CFra_Id = CDFra.CFra_Id INNER JOIN Productos ON CDFra.Prod_Id = Productos.Prod_Id").Rows(0).ItemArray))
     End Sub
 
     <Fact>
