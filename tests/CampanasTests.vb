@@ -23,13 +23,40 @@ Public Class CampanasTests
         g.EndEdit()
     End Sub
 
-    ''' <summary>Abre Facturacion > Campañas (modal); la accion se hace con la ventana abierta, que luego se cierra con Salir.</summary>
+    ''' <summary>
+    ''' Abre Facturacion > Campañas (modal) y, ya abierta, hace lo que el usuario; la ventana se
+    ''' cierra con Salir, o sin mas si algo falla, y el fallo sale en la prueba.
+    ''' </summary>
     Public Shared Sub EnCampañas(ByVal accion As Action(Of frmFraCampañas))
+        Dim fallo As Exception = Nothing
         Ui.AlAbrir(Of frmFraCampañas)(Sub(f)
-                                          accion(f)
-                                          Pulsar(f.mnuFichaSalir)
+                                          Try
+                                              accion(f)
+                                              Pulsar(f.mnuFichaSalir)
+                                          Catch ex As Exception
+                                              fallo = ex
+                                              If Not f.IsDisposed Then f.Dispose()
+                                          End Try
                                       End Sub)
         Ui.Run(Sub() Global.MDIFra.My.MyProject.Forms.MDIFra.mnuFactCampañas.PerformClick())
+        If fallo IsNot Nothing Then Throw New Exception("En frmFraCampañas: " & fallo.ToString(), fallo)
+    End Sub
+
+    ''' <summary>Listado Productos en la fila: en la ficha de productos, su fila y Aceptar.</summary>
+    Private Shared Sub ElegirProducto(ByVal f As frmFraCampañas, ByVal fila As Integer, ByVal nombre As String)
+        Ui.AlAbrir(Of frmFraFichaProductos)(Sub(p)
+                                                p.dgvList.CurrentCell = p.dgvList.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("Nombre").Value) = nombre).Cells("Nombre")
+                                                Pulsar(p.ToolStrip1.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Aceptar"))
+                                            End Sub)
+        f.dgvDetalles.CurrentCell = f.dgvDetalles("Concepto", fila)
+        Pulsar(f.mnuDetListProd)
+    End Sub
+
+    ''' <summary>Un tipo de Iva General (21 %), la familia VARIOS y dos productos, despues de conectar.</summary>
+    Public Shared Sub Productos()
+        Db.Exec("INSERT INTO Iva (Nombre, Iva, Rec, Bloq) VALUES ('General', 21, 5.2, 0)")
+        Db.Exec("INSERT INTO Familias (Nombre, Bloq) VALUES ('VARIOS', 0)")
+        Db.Exec("INSERT INTO Productos (Codigo, Nombre, Unidades, Precio, Dto, Iva_Id, Fam_Id, Bloq) VALUES ('000000001', 'Tornillos', 1, 10, 0, 2, 2, 0), ('000000002', 'Libros', 2, 12.5, 0, 2, 2, 0)")
     End Sub
 
     Private Function Lineas() As String
@@ -39,17 +66,23 @@ Public Class CampanasTests
     <Fact>
     Public Sub UnaCampañaNuevaSeGuardaConSusLineasEnOrden()
         Db.Arrancar()
+        Productos()
         EnCampañas(Sub(f)
                        Pulsar(f.mnuFichaNuevo)
                        f.txtNombre.Text = "Navidad"
                        f.txtDoc.Text = "F"
                        Escribir(f.dgvDetalles, "Concepto", 0, "Felices fiestas")
-                       Escribir(f.dgvDetalles, "Concepto", 2, "Oferta")
+                       ElegirProducto(f, 1, "Tornillos")
+                       Escribir(f.dgvDetalles, "Unidades", 1, "3")
+                       Escribir(f.dgvDetalles, "Dto", 1, "10")
+                       ElegirProducto(f, 2, "Libros")
                        Ui.Respuestas.Enqueue(DialogResult.Yes)
                        Pulsar(f.mnuFichaGuardar)
                    End Sub)
         Assert.Equal("Navidad F", CStr(Db.Valor("SELECT CONCAT(Nombre, ' ', Doc) FROM CFra")))
-        Assert.Equal("1 Felices fiestas 0; 2 Oferta 0", Lineas())
+        ' Importe como la linea de la factura: 3 x 10,00 = 30,00 menos el 10 % = 27,00; 2 x 12,50 = 25,00
+        Assert.Equal("1 Felices fiestas 0; 2 Tornillos 27; 3 Libros 25", Lineas())
+        Assert.Equal("1 1 1 0 0 0; 2 2 2 3 10 10; 2 3 2 2 12,5 0", String.Join("; ", Db.Tabla("SELECT Fam_Id, Prod_Id, Iva_Id, Unidades, Precio, Dto FROM CDFra ORDER BY Linea").Rows.Cast(Of DataRow)().Select(Function(r) String.Join(" ", r.ItemArray))))
     End Sub
 
     ''' <summary>Quitar una linea y guardar deja las demas numeradas en orden; Eliminar quita la campaña y sus lineas.</summary>
