@@ -7,20 +7,29 @@ Public Class IniFicherosTests
         Db.Cerrar()
     End Sub
 
-    ''' <summary>Abre la ventana desde el menu, marca todas las casillas del grupo, pulsa su boton (Si) y sale.</summary>
-    Private Sub Inicializar(ByVal grupo As Func(Of frmFraIniFicheros, GroupBox), ByVal boton As Func(Of frmFraIniFicheros, Button))
+    Private Const Confirmacion = "¿Está seguro de borrar los datos de los Ficheros seleccionados?"
+
+    ''' <summary>Abre la ventana desde el menu, hace lo que el usuario y sale.</summary>
+    Private Sub EnVentana(ByVal accion As Action(Of frmFraIniFicheros))
         Ui.AlAbrir(Of frmFraIniFicheros)(Sub(f)
-                                             For Each c In grupo(f).Controls.OfType(Of CheckBox)()
-                                                 c.Checked = True
-                                             Next
-                                             Ui.Respuestas.Enqueue(DialogResult.Yes)
-                                             boton(f).PerformClick()
+                                             accion(f)
                                              f.btnSalir.PerformClick()
                                          End Sub)
         Ui.Mensajes.Clear()
         Ui.Run(Sub() Global.MDIFra.My.MyProject.Forms.MDIFra.mnuHerrIniFicheros.PerformClick())
+    End Sub
+
+    ''' <summary>Marca todas las casillas del grupo y pulsa su boton (Si).</summary>
+    Private Sub Inicializar(ByVal grupo As Func(Of frmFraIniFicheros, GroupBox), ByVal boton As Func(Of frmFraIniFicheros, Button))
+        EnVentana(Sub(f)
+                      For Each c In grupo(f).Controls.OfType(Of CheckBox)()
+                          c.Checked = True
+                      Next
+                      Ui.Respuestas.Enqueue(DialogResult.Yes)
+                      boton(f).PerformClick()
+                  End Sub)
         ' Solo la confirmacion: ni error ni "No hay Ficheros seleccionados"
-        Assert.Equal({"¿Está seguro de borrar los datos de los Ficheros seleccionados?"}, Ui.Mensajes.ToArray())
+        Assert.Equal({Confirmacion}, Ui.Mensajes.ToArray())
     End Sub
 
     ''' <summary>Herramientas > Configurar Aplicacion: la conexion de nuevo (AbrirBaseDatos).</summary>
@@ -101,6 +110,23 @@ Public Class IniFicherosTests
         For Each t In {"Albaranes", "Facturas", "Detalles", "Recibos", "LibIngresos", "LIIva", "LibGastos", "LGIva"}
             Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM " & t)))
         Next
+        Assert.Equal("Uno", Nombres("Clientes"))
+    End Sub
+
+    ''' <summary>Contestar No no borra; sin casillas marcadas, tras confirmar, avisa y no borra.</summary>
+    <Fact>
+    Public Sub SinConfirmarOSinCasillasNoSeBorraNada()
+        Db.Arrancar()
+        Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Nombre) VALUES ('000000001', 'Uno', 'Uno')")
+        EnVentana(Sub(f)
+                      f.chkClientes.Checked = True
+                      Ui.Respuestas.Enqueue(DialogResult.No)
+                      f.btnBorrarFEmpresa.PerformClick()
+                      f.chkClientes.Checked = False
+                      Ui.Respuestas.Enqueue(DialogResult.Yes)
+                      f.btnBorrarFEmpresa.PerformClick()
+                  End Sub)
+        Assert.Equal({Confirmacion, Confirmacion, "No hay Ficheros seleccionados" & vbCrLf & vbCrLf & "Seleccione los Ficheros que desea Borrrar"}, Ui.Mensajes.ToArray())
         Assert.Equal("Uno", Nombres("Clientes"))
     End Sub
 End Class
