@@ -12,11 +12,12 @@ if [ -z "$DISPLAY" ]; then
 fi
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 cd tests/bin/Debug/net48
+log=$(mktemp /tmp/mdifra-tests.XXXXXX.log)
 set +e
-LANG=es_ES.UTF-8 MONO_IOMAP=all mono "$runner" MDIFra.Tests.dll -parallel none -noshadow "$@" | tee /tmp/mdifra-tests.log
+LANG=es_ES.UTF-8 MONO_IOMAP=all mono "$runner" MDIFra.Tests.dll -parallel none -noshadow "$@" | tee "$log"
 rc=${PIPESTATUS[0]}
 set -e
-line=$(grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" /tmp/mdifra-tests.log | tail -1)
+line=$(grep -aE "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" "$log" | tail -1)
 total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
 errors=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
 failed=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
