@@ -266,6 +266,8 @@ Partial Public Class frmFraFactura
                                 dgvDetalles("Iva_Id", pos).Value = drx2("Iva_Id")
                                 dgvDetalles("Iva", pos).Value = drx2("Iva")
                             End If
+
+                            Recalcular()
                         End If
                     Next
                 End If

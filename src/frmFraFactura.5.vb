@@ -67,10 +67,12 @@ Partial Public Class frmFraFactura
                      If mregFra.RIva_Id = 2 Then ' Si está acogido a Recargo de Equivalencia
                         ' The running surcharge for this rate is rounded to cents after each line
                         ' is added. The VAT amount, by contrast, is rounded once per line.
+                        Iva -= LIva(x).cRec
                         LIva(x).cRec += Imp * LIva(x).Rec / 100
                         LIva(x).cRec = FormatNum(LIva(x).cRec, 2, True)
-                        ' The surcharge is folded into the line's VAT, so tIva and the VAT label
-                        ' include it. dgvIvas still shows it in a separate column.
+                        ' The line's share of the running surcharge (new total less the old) is
+                        ' folded into the line's VAT, so tIva and the VAT label include it.
+                        ' dgvIvas still shows it in a separate column.
                         Iva += LIva(x).cRec
                      End If
                   End If

@@ -1261,6 +1261,7 @@ Module modSyroRex
                     rFra.fecha = .Item("Fecha")
                     rFra.FP_Id = .Item("FP_Id")
                     rFra.Cl_Id = .Item("Cl_Id")
+                    rFra.RIva_Id = .Item("RIva_Id")
                 End With
 
                 If Not rFra.Cl_Id = rAlb.Cl_Id Then
@@ -1818,6 +1819,9 @@ Module modSyroRex
                                 ' The surcharge is added only when the invoice's RIva_Id is 2,
                                 ' using the Rec rate of the same IVA type.
                                 If rFra.RIva_Id = 2 Then
+                                    ' The line takes its share of the running surcharge: the new
+                                    ' total less the old one.
+                                    cuotaIva = cuotaIva - LIva(num).crec
                                     LIva(num).crec = LIva(num).crec + (importe * LIva(num).Rec / 100)
                                     LIva(num).crec = FormatNum(LIva(num).crec, 2, True)
                                     cuotaIva = cuotaIva + LIva(num).crec
@@ -2202,6 +2206,20 @@ salir1:
             rFra.Fra_Id = ValCDbl(comando.ExecuteScalar())
             comando.Dispose()
 
+            ' The totals and the receipts below need the invoice's VAT regime, number, date,
+            ' customer and payment form, not only its Fra_Id.
+            dAd = New MySqlDataAdapter("SELECT * FROM Facturas WHERE Fra_Id = @Fra_Id", myConn)
+            dAd.SelectCommand.Parameters.AddWithValue("@Fra_Id", rFra.Fra_Id)
+            dAd.Fill(dSet, "Fra")
+            With dSet.Tables("Fra").Rows(0)
+                rFra.numero = .Item("Numero")
+                rFra.fecha = .Item("Fecha")
+                rFra.Cl_Id = .Item("Cl_Id")
+                rFra.FP_Id = .Item("FP_Id")
+                rFra.RIva_Id = .Item("RIva_Id")
+            End With
+            dSet.Tables.Remove("Fra")
+
             strSQL = "SELECT * FROM Detalles WHERE Fra_Id = " & rFra.Fra_Id.ToString
             daAlb = New MySqlDataAdapter(strSQL, myConn)
             daAlb.Fill(dSet, "Detalles")
@@ -2220,6 +2238,9 @@ salir1:
                                 LIva(num).base += importe
                                 LIva(num).civa += cuotaIva
                                 If rFra.RIva_Id = 2 Then
+                                    ' The line takes its share of the running surcharge: the new
+                                    ' total less the old one.
+                                    cuotaIva = cuotaIva - LIva(num).crec
                                     LIva(num).crec = LIva(num).crec + (importe * LIva(num).Rec / 100)
                                     LIva(num).crec = FormatNum(LIva(num).crec, 2, True)
                                     cuotaIva = cuotaIva + LIva(num).crec
