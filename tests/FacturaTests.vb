@@ -49,18 +49,12 @@ Public Class FacturaTests
         Ui.Run(Sub() f.btnListClientes.PerformClick())
     End Sub
 
-    ''' <summary>
-    ''' Listado Productos en la fila dada. Hasta que la ficha de productos llegue a main, la
-    ''' eleccion la hace aqui lo que ella dejara: regProd del producto y SelectItem.
-    ''' </summary>
+    ''' <summary>Listado Productos en la fila dada: la ficha de productos (Tag "Salir"), su fila y Aceptar.</summary>
     Private Sub ElegirProducto(ByVal f As frmFraFactura, ByVal fila As Integer, ByVal prodId As Integer)
-        Dim p = Db.Tabla("SELECT Productos.*, Iva.Iva AS PIva, Familias.Nombre AS FNombre FROM Productos INNER JOIN Iva ON Productos.Iva_Id = Iva.Iva_Id INNER JOIN Familias ON Productos.Fam_Id = Familias.Fam_Id WHERE Prod_Id = @p0", prodId).Rows(0)
+        Dim codigo = CStr(Db.Valor("SELECT Codigo FROM Productos WHERE Prod_Id = @p0", prodId))
         Ui.AlAbrir(Of frmFraFichaProductos)(Sub(x)
-                                                regProd.Prod_Id = p("Prod_Id") : regProd.Codigo = p("Codigo") : regProd.Nombre = p("Nombre")
-                                                regProd.Unidades = p("Unidades") : regProd.Precio = p("Precio") : regProd.Dto = p("Dto")
-                                                regProd.Iva_Id = p("Iva_Id") : regProd.Iva = p("PIva") : regProd.Fam_Id = p("Fam_Id") : regProd.FNombre = p("FNombre")
-                                                SelectItem = True
-                                                x.Close()
+                                                x.dgvList.CurrentCell = x.dgvList.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("Codigo").Value) = codigo).Cells("Nombre")
+                                                Pulsar(x.ToolStrip1.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Aceptar"))
                                             End Sub)
         Ui.Run(Sub()
                    f.dgvDetalles.CurrentCell = f.dgvDetalles("Concepto", fila)
