@@ -168,7 +168,7 @@ Partial Public Class frmFraFactura
                 My.Forms.frmFraFichaProductos.ShowDialog()
                 If SelectItem = True Then
                     i = dgvDetalles.CurrentRow.Index
-                    dgvDetalles("LineaFra", i).Value = i          'LineaFra'
+                    dgvDetalles("LineaFra", i).Value = i + 1      'LineaFra'
                     dgvDetalles("Doc", i).Value = "T"          'Doc
 
                     dgvDetalles("Fam_Id", i).Value = regProd.Fam_Id       'Fam_Id'
