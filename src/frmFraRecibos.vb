@@ -819,9 +819,10 @@ Public Class frmFraRecibos
         Me.Cursor = Cursors.WaitCursor
         Try
             If Not IsNothing(dgvRecibos.CurrentRow) Then
-                ' Removing the grid row deletes its bound DataRow. The Update that follows also
-                ' sends any other unsaved Sel, Impr, Vto or state changes.
-                dgvRecibos.Rows.Remove(dgvRecibos.CurrentRow)
+                ' Deleting the bound DataRow also removes the grid row (under Mono, Rows.Remove on
+                ' a bound grid leaves the DataRow). The Update that follows also sends any other
+                ' unsaved Sel, Impr, Vto or state changes.
+                CType(dgvRecibos.CurrentRow.DataBoundItem, DataRowView).Delete()
                 daRecibos.Update(dsBase, "Recibos")
                 mFichaChange = False
             End If

@@ -471,13 +471,12 @@ Partial Public Class frmFraRemesas
             writer.Flush()
             Application.DoEvents()
             writer.Close()
+            strMensaje = "El Archivo " & mregRem.Nemo & ".xml se ha creado en :" & vbCrLf & vbCrLf
+            strMensaje = strMensaje & ArchivoXml
         Catch ex As Exception
             strMensaje = ""
             MsgBox(ex.Message)
         End Try
-
-        strMensaje = "El Archivo " & mregRem.Nemo & ".xml se ha creado en :" & vbCrLf & vbCrLf
-        strMensaje = strMensaje & ArchivoXml
     End Sub
 
     ''' <summary>

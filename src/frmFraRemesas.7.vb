@@ -219,8 +219,8 @@ Partial Public Class frmFraRemesas
             ' results.
             dsBase.Tables("Recibos").Rows.Clear()
             daRec.SelectCommand.CommandText = strQry
-            ' The same SelectCommand serves both the receipt and the remittance search, so its old
-            ' parameters are removed before new ones are added with the same names.
+            ' A new search replaces the old one, so its parameters are removed before new ones are
+            ' added with the same names.
             daRec.SelectCommand.Parameters.Clear()
             ' Both dates are always bound, even when no date condition uses them. They hold
             ' whatever the last combo or date-box event stored.
@@ -378,11 +378,11 @@ Partial Public Class frmFraRemesas
             strQry += " ORDER BY Remesas.FechaCreacion"
 
             dsBase.Tables("Remesas").Rows.Clear()
-            daRec.SelectCommand.CommandText = strQry
-            daRec.SelectCommand.Parameters.Clear()
-            daRec.SelectCommand.Parameters.AddWithValue("@RemFechaInicio", RemFechaInicio)
-            daRec.SelectCommand.Parameters.AddWithValue("@RemFechaFinal", RemFechaFinal)
-            daRec.Fill(dsBase, "Remesas")
+            daRem.SelectCommand.CommandText = strQry
+            daRem.SelectCommand.Parameters.Clear()
+            daRem.SelectCommand.Parameters.AddWithValue("@RemFechaInicio", RemFechaInicio)
+            daRem.SelectCommand.Parameters.AddWithValue("@RemFechaFinal", RemFechaFinal)
+            daRem.Fill(dsBase, "Remesas")
 
         Catch ex As Exception
             MsgBox(ex.Message)

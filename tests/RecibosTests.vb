@@ -1,0 +1,235 @@
+''' <summary>
+''' Datos de cobro comunes a Recibos y Remesas: la cuenta bancaria de la empresa, dos clientes con
+''' IBAN, BIC y mandato, dos facturas y sus recibos (como los deja la factura), puestos por SQL.
+''' </summary>
+Public Module Cobros
+    Public ReadOnly Property Año As Integer
+        Get
+            Return Now.Year
+        End Get
+    End Property
+
+    Public Function F(ByVal mes As Integer, ByVal dia As Integer) As Date
+        Return New Date(Año, mes, dia)
+    End Function
+
+    Public Sub Sembrar()
+        Db.Exec("INSERT INTO CtaBanco (Banco, BIC, IBAN, SufijoRecibos) VALUES ('Banco Rioja', 'CAZRES2ZXXX', 'ES9121000418450200051332', '001')")
+        Dim cli = "INSERT INTO Clientes (Codigo, Cuenta, Nombre, Direccion, CodPostal, Poblacion, Provincia, NIF, Banco, BIC, IBAN, MandatoRef, MandatoFecha, CliAsJuridica) VALUES (@p0, @p1, @p1, @p2, '26001', 'LOGROÑO', 'LA RIOJA', @p3, @p4, @p5, @p6, @p7, @p8, @p9)"
+        Db.Exec(cli, "000000001", "Ana Perez Gil", "Calle Mayor 1", "12345678Z", "Caixa", "CAIXESBBXXX", "ES7921000813610123456789", "MAND-0001", New Date(2023, 5, 10), False)
+        Db.Exec(cli, "000000002", "Talleres Ebro SL", "Poligono Cantabria 7", "B26000000", "Santander", "BSCHESMMXXX", "ES6000491500051234567892", "MAND-0002", New Date(2022, 11, 2), True)
+        Db.Exec("INSERT INTO Facturas (Numero, Fecha, Cl_Id, Base, IVA, Importe, Sel, Impr, Conta) VALUES (1, @p0, 1, 100, 21, 121, 0, 0, 0), (2, @p1, 2, 207.02, 21, 250.5, 0, 0, 0)", F(3, 1), F(4, 15))
+        Dim rec = "INSERT INTO Recibos (Numero, Cl_Id, Fra_Id, Importe, Lugar, Fecha, Vto, NPlazo, TPlazo, Sel, Impr, ER_Id, Obs) VALUES (@p0, @p1, @p2, @p3, 'LOGROÑO', @p4, @p5, @p6, @p7, 0, 0, 1, '')"
+        Db.Exec(rec, "FRA 0001", 1, 1, 121.0, F(3, 1), F(3, 31), 1, 1)
+        Db.Exec(rec, "FRA 0002", 2, 2, 125.25, F(4, 15), F(5, 15), 1, 2)
+        Db.Exec(rec, "FRA 0002", 2, 2, 125.25, F(4, 15), F(6, 15), 2, 2)
+    End Sub
+
+    ''' <summary>
+    ''' Lo que hace el usuario en el listado de seleccion mientras frmFraListados no esta en main:
+    ''' deja el registro elegido en la variable global y SelectItem, y lo cierra.
+    ''' </summary>
+    ''' <summary>
+    ''' Un clic en un boton de barra: en Mono PerformClick solo levanta el Click del boton; el clic del
+    ''' raton levanta ademas ItemClicked de la barra (ToolStrip.OnMouseUp), que es lo que usa el programa.
+    ''' </summary>
+    Public Sub Pulsar(ByVal boton As ToolStripItem)
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(boton.Owner, New Object() {New ToolStripItemClickedEventArgs(boton)})
+        boton.PerformClick()
+    End Sub
+
+    Public Sub ClicCelda(ByVal dgv As DataGridView, ByVal columna As String, ByVal fila As Integer)
+        dgv.CurrentCell = dgv(columna, fila)
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dgv, New Object() {New DataGridViewCellEventArgs(dgv.Columns(columna).Index, fila)})
+    End Sub
+
+    Public Sub ElegirEnLista(ByVal eleccion As Action)
+        Ui.AlAbrir(Of frmFraListados)(Sub(f)
+                                          eleccion()
+                                          SelectItem = True
+                                          f.Close()
+                                      End Sub)
+    End Sub
+
+    Public Sub ElegirCliente(ByVal id As Integer)
+        Dim t = Db.Tabla("SELECT * FROM Clientes WHERE Cl_Id = @p0", id)
+        ElegirEnLista(Sub()
+                          regCli.Cl_Id = id
+                          regCli.Cuenta = CStr(t.Rows(0)("Cuenta"))
+                      End Sub)
+    End Sub
+
+    Public Sub ElegirEstado(ByVal id As Integer)
+        ElegirEnLista(Sub()
+                          regER.ER_Id = id
+                          regER.Nombre = CStr(Db.Valor("SELECT Nombre FROM EstRec WHERE ER_Id = @p0", id))
+                      End Sub)
+    End Sub
+
+    Public Sub ElegirFactura(ByVal numero As Integer)
+        Dim t = Db.Tabla("SELECT * FROM Facturas WHERE Numero = @p0", numero)
+        ElegirEnLista(Sub()
+                          regFra.Fra_Id = CInt(t.Rows(0)("Fra_Id"))
+                          regFra.numero = numero
+                          regFra.Cl_Id = CInt(t.Rows(0)("Cl_Id"))
+                          regFra.fecha = CDate(t.Rows(0)("Fecha"))
+                          regFra.Importe = CDbl(t.Rows(0)("Importe"))
+                      End Sub)
+    End Sub
+End Module
+
+''' <summary>Facturacion > Recibos (frmFraRecibos).</summary>
+<Collection("Programa")>
+Public Class RecibosTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Db.Cerrar()
+    End Sub
+
+    Private Function Abrir() As frmFraRecibos
+        Db.Arrancar()
+        Cobros.Sembrar()
+        Return Ui.Run(Function()
+                          Global.MDIFra.My.MyProject.Forms.MDIFra.mnuFactRecibos.PerformClick()
+                          Return Global.MDIFra.My.MyProject.Forms.frmFraRecibos
+                      End Function)
+    End Function
+
+    <Fact>
+    Public Sub MostrarEnseñaLosRecibosDeLasFacturasYFiltraPorCliente()
+        Dim f = Abrir()
+        Ui.Run(Sub() f.btnMostrar.PerformClick())
+        Assert.Equal(3, Ui.Run(Function() f.dgvRecibos.RowCount))
+        Assert.Equal("371,50", Ui.Run(Function() f.lblImporte.Text))
+        Cobros.ElegirCliente(2)
+        Ui.Run(Sub()
+                   f.btnListClientes.PerformClick()
+                   f.chkCliente.Checked = True
+                   f.btnMostrar.PerformClick()
+               End Sub)
+        Assert.Equal(2, Ui.Run(Function() f.dgvRecibos.RowCount))
+        Assert.Equal("Talleres Ebro SL", Ui.Run(Function() f.txtCliente.Text))
+        ' Factura 2 con vencimiento en Junio: solo el segundo plazo
+        Cobros.ElegirFactura(2)
+        Ui.Run(Sub()
+                   f.btnListFacturas.PerformClick()
+                   f.chkCliente.Checked = False
+                   f.chkFactura.Checked = True
+                   f.chkFechaVto.Checked = True
+                   f.cmbEntrefechas.SelectedIndex = 9
+                   f.btnMostrar.PerformClick()
+               End Sub)
+        Assert.Equal("Junio", Ui.Run(Function() f.cmbEntrefechas.Text))
+        Assert.Equal(1, Ui.Run(Function() f.dgvRecibos.RowCount))
+        Assert.Equal(2, Ui.Run(Function() CInt(f.dgvRecibos("NPlazo", 0).Value)))
+        Assert.Equal("125,25", Ui.Run(Function() f.lblImporte.Text))
+        Assert.Empty(Ui.Mensajes.Where(Function(m) Not m.StartsWith("La conexion")))
+    End Sub
+
+    <Fact>
+    Public Sub NuevoGuardaUnReciboManualDelClienteElegido()
+        Dim f = Abrir()
+        ' La ficha de clientes como listado (Tag = "Salir"): el usuario elige a Ana y pulsa Aceptar
+        Ui.AlAbrir(Of frmFraFichaClientes)(Sub(c)
+                                               regCli = New datCli With {.Cl_Id = 1, .Cuenta = "Ana Perez Gil", .NIF = "12345678Z", .IBAN = "ES7921000813610123456789"}
+                                               SelectItem = True
+                                               c.Close()
+                                           End Sub)
+        Cobros.ElegirEstado(1)
+        Ui.Run(Sub()
+                   Cobros.Pulsar(f.mnuRecNuevo)
+                   Cobros.Pulsar(f.mnuRecListCliente)
+                   Cobros.Pulsar(f.mnuRecListER)
+                   f.rNumero.Text = "MAN 0001"
+                   f.rNPlazo.Text = "1"
+                   f.rTPlazo.Text = "1"
+                   f.rLugar.Text = "LOGROÑO"
+                   f.rImporte.Text = "45,60"
+                   f.rFecha.Text = "10/02/" & Cobros.Año
+                   f.rVto.Text = "10/03/" & Cobros.Año
+                   Cobros.Pulsar(f.mnuRecGuardar)
+               End Sub)
+        Assert.Equal("Ana Perez Gil", Ui.Run(Function() f.rCliNombre.Text))
+        Dim t = Db.Tabla("SELECT * FROM Recibos WHERE Numero = 'MAN 0001'")
+        Assert.Equal(1, t.Rows.Count)
+        Assert.Equal(1, CInt(t.Rows(0)("Cl_Id")))
+        Assert.Equal(0, CInt(t.Rows(0)("Fra_Id")))
+        Assert.Equal(45.6, CDbl(t.Rows(0)("Importe")))
+        Assert.Equal(Cobros.F(3, 10), CDate(t.Rows(0)("Vto")))
+        Assert.Empty(Ui.Mensajes.Where(Function(m) Not m.StartsWith("La conexion")))
+    End Sub
+
+    <Fact>
+    Public Sub NuevoFraListadoPreparaElReciboDeLaFacturaYLoGuarda()
+        Dim f = Abrir()
+        Cobros.ElegirFactura(2)
+        Cobros.ElegirEstado(1)
+        Ui.Run(Sub()
+                   Cobros.Pulsar(f.mnuRecNuevoFraL)
+                   Cobros.Pulsar(f.mnuRecListER)
+               End Sub)
+        Assert.Equal("FRA 0002", Ui.Run(Function() f.rNumero.Text))
+        Assert.Equal("Talleres Ebro SL", Ui.Run(Function() f.rCliNombre.Text))
+        Assert.Equal("ES6000491500051234567892", Ui.Run(Function() f.rIBAN.Text))
+        Ui.Run(Sub() Cobros.Pulsar(f.mnuRecGuardar))
+        Assert.Equal(3L, CLng(Db.Valor("SELECT COUNT(*) FROM Recibos WHERE Fra_Id = 2")))
+        Assert.Empty(Ui.Mensajes.Where(Function(m) Not m.StartsWith("La conexion")))
+    End Sub
+
+    <Fact>
+    Public Sub NuevoFraYNuevoDatPartenDelReciboElegidoEnLaLista()
+        Dim f = Abrir()
+        Ui.Run(Sub()
+                   f.btnMostrar.PerformClick()
+                   Cobros.ClicCelda(f.dgvRecibos, "Numero", 0)
+                   Cobros.Pulsar(f.mnuRecNuevoFra)
+                   f.rNPlazo.Text = "2"
+                   f.rTPlazo.Text = "2"
+                   Cobros.Pulsar(f.mnuRecGuardar)
+                   Cobros.Pulsar(f.mnuRecNuevoDat)
+                   f.rNumero.Text = "MAN 0002"
+                   Cobros.Pulsar(f.mnuRecGuardar)
+               End Sub)
+        Dim t = Db.Tabla("SELECT Numero, Fra_Id, Cl_Id, NPlazo, Importe FROM Recibos WHERE Rec_Id > 3 ORDER BY Rec_Id")
+        Assert.Equal("FRA 0001|1|1|2|121", String.Join("|", t.Rows(0).ItemArray))
+        Assert.Equal("MAN 0002|0|1|2|121", String.Join("|", t.Rows(1).ItemArray))
+        ' La lista se recarga con el mismo filtro: ya estan los dos nuevos
+        Assert.Equal(5, Ui.Run(Function() f.dgvRecibos.RowCount))
+    End Sub
+
+    <Fact>
+    Public Sub DuplicarYEliminarLosSeleccionadosYElReciboActivo()
+        Dim f = Abrir()
+        Ui.Run(Sub()
+                   f.btnMostrar.PerformClick()
+                   f.dgvRecibos("Sel", 0).Value = True
+                   f.mnuDuplicarSel.PerformClick()
+               End Sub)
+        Assert.Equal(1L, CLng(Db.Valor("SELECT COUNT(*) FROM Recibos WHERE Numero = 'COPFRA 0001' AND Sel = 1")))
+        Assert.Equal(4, Ui.Run(Function() f.dgvRecibos.RowCount))
+        ' La copia vuelve marcada (la marca del original no se habia guardado): Eliminar Seleccion la quita
+        Ui.Run(Sub() f.mnuEliminarSel.PerformClick())
+        Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM Recibos WHERE Numero = 'COPFRA 0001'")))
+        Ui.Run(Sub()
+                   f.dgvRecibos.CurrentCell = f.dgvRecibos("Numero", 0)
+                   f.mnuEliminarRecibo.PerformClick()
+               End Sub)
+        Assert.Equal("FRA 0002,FRA 0002", String.Join(",", Db.Tabla("SELECT Numero FROM Recibos").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
+        Assert.Equal(2, Ui.Run(Function() f.dgvRecibos.RowCount))
+    End Sub
+
+    <Fact>
+    Public Sub ImpReciboPasaElReciboActivoAImpresos()
+        Dim f = Abrir()
+        Ui.Run(Sub()
+                   f.btnMostrar.PerformClick()
+                   f.dgvRecibos.CurrentCell = f.dgvRecibos("Numero", 1)
+                   f.mnuImpRecibo.PerformClick()
+               End Sub)
+        Dim imp = Ui.Run(Function() Global.MDIFra.My.MyProject.Forms.frmFraImpresos)
+        Assert.Equal("Recibos", imp.PrintDoc)
+        Assert.EndsWith("WHERE Rec_Id = 2", imp.QryDs)
+        Assert.Equal(1, Db.Tabla(imp.QryDs).Rows.Count)
+    End Sub
+End Class
