@@ -232,4 +232,40 @@ Public Class RecibosTests
         Assert.EndsWith("WHERE Rec_Id = 2", imp.QryDs)
         Assert.Equal(1, Db.Tabla(imp.QryDs).Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub SeleccionadosImpresosYEstadoFiltranPorLoGuardadoEnLaLista()
+        Dim f = Abrir()
+        Db.Exec("INSERT INTO EstRec (ER_Id, Nombre) VALUES (2, 'Cobrado')")
+        Cobros.ElegirEstado(2)
+        Ui.Run(Sub()
+                   f.btnMostrar.PerformClick()
+                   f.dgvRecibos("Sel", 0).Value = True
+                   f.dgvRecibos("Impr", 1).Value = True
+                   f.btnListInsEstado.PerformClick()
+                   f.chkInsEstado.Checked = True
+               End Sub)
+        ' Con Insertar Estado marcado, un clic en la columna Estado pone el estado elegido
+        Ui.Run(Sub()
+                   Dim e As New DataGridViewCellMouseEventArgs(f.dgvRecibos.Columns("ERNombre").Index, 2, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   GetType(DataGridView).GetMethod("OnCellMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.dgvRecibos, New Object() {e})
+                   ' El usuario pasa por las filas al marcar: cada cambio de fila deja la anterior en la tabla
+                   For i = 0 To 2
+                       f.dgvRecibos.CurrentCell = f.dgvRecibos("Numero", i)
+                   Next
+                   f.dgvRecibos.CurrentCell = f.dgvRecibos("Numero", 0)
+                   f.btnGuardarList.PerformClick()
+               End Sub)
+        Dim lista = Function(chk As CheckBox) Ui.Run(Function()
+                                                          chk.Checked = True
+                                                          f.btnMostrar.PerformClick()
+                                                          chk.Checked = False
+                                                          Return String.Join(",", f.dgvRecibos.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Numero").Value & "/" & r.Cells("NPlazo").Value))
+                                                      End Function)
+        Assert.Equal("FRA 0001/1", lista(f.chkSelec))
+        Assert.Equal("FRA 0002/1", lista(f.chkImpresos))
+        Cobros.ElegirEstado(2)
+        Ui.Run(Sub() f.btnListEstado.PerformClick())
+        Assert.Equal("FRA 0002/2", lista(f.chkEstado))
+    End Sub
 End Class

@@ -66,6 +66,11 @@ Public Class RemesasTests
         Assert.Equal(Cobros.F(3, 31), CDate(rem1.Rows(0)("FechaVto")))
         Assert.Equal("FRA 0001/1,FRA 0002/2", String.Join(",", Db.Tabla("SELECT Numero, NPlazo FROM Recibos WHERE Rem_Id = @p0 ORDER BY Vto", rem1.Rows(0)("Rem_Id")).Rows.Cast(Of DataRow).Select(Function(r) r("Numero") & "/" & r("NPlazo"))))
         Assert.Equal(New String() {"La conexion esta abierta a la Base de Datos : BD01", "¿Desea Guardar los Datos?"}, Ui.Mensajes.ToArray())
+        ' Imprimir > Remesa pasa la remesa activa a Impresos
+        Ui.Run(Sub() f.mnuImprRemesa.PerformClick())
+        Dim imp = Ui.Run(Function() Global.MDIFra.My.MyProject.Forms.frmFraImpresos)
+        Assert.Equal("BancoRemesa", imp.PrintDoc)
+        Assert.Equal(CLng(rem1.Rows(0)("Rem_Id")), imp.Numero)
     End Sub
 
     <Fact>
@@ -108,6 +113,7 @@ Public Class RemesasTests
         ' Otra vez en la lista: Mostrar las remesas y abrir la guardada
         Ui.Run(Sub()
                    f.TabControl1.SelectedIndex = 0
+                   f.chkRemFechaCreacion.Checked = True
                    f.btnMostrarRemesas.PerformClick()
                    Cobros.ClicCelda(f.dgvRemesas, "Numero", 0)
                End Sub)
