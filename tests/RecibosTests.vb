@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Datos de cobro comunes a Recibos y Remesas: la cuenta bancaria de la empresa, dos clientes con
-''' IBAN, BIC y mandato, dos facturas y sus recibos (como los deja la factura), puestos por SQL.
+''' IBAN, BIC y mandato, dos facturas y sus recibos (como los deja la factura), puestos por SQL; y
+''' los clics que Mono no levanta con PerformClick.
 ''' </summary>
 Public Module Cobros
     Public ReadOnly Property Año As Integer
@@ -43,39 +44,6 @@ Public Module Cobros
         GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dgv, New Object() {New DataGridViewCellEventArgs(dgv.Columns(columna).Index, fila)})
     End Sub
 
-    Public Sub ElegirEnLista(ByVal eleccion As Action)
-        Ui.AlAbrir(Of frmFraListados)(Sub(f)
-                                          eleccion()
-                                          SelectItem = True
-                                          f.Close()
-                                      End Sub)
-    End Sub
-
-    Public Sub ElegirCliente(ByVal id As Integer)
-        Dim t = Db.Tabla("SELECT * FROM Clientes WHERE Cl_Id = @p0", id)
-        ElegirEnLista(Sub()
-                          regCli.Cl_Id = id
-                          regCli.Cuenta = CStr(t.Rows(0)("Cuenta"))
-                      End Sub)
-    End Sub
-
-    Public Sub ElegirEstado(ByVal id As Integer)
-        ElegirEnLista(Sub()
-                          regER.ER_Id = id
-                          regER.Nombre = CStr(Db.Valor("SELECT Nombre FROM EstRec WHERE ER_Id = @p0", id))
-                      End Sub)
-    End Sub
-
-    Public Sub ElegirFactura(ByVal numero As Integer)
-        Dim t = Db.Tabla("SELECT * FROM Facturas WHERE Numero = @p0", numero)
-        ElegirEnLista(Sub()
-                          regFra.Fra_Id = CInt(t.Rows(0)("Fra_Id"))
-                          regFra.numero = numero
-                          regFra.Cl_Id = CInt(t.Rows(0)("Cl_Id"))
-                          regFra.fecha = CDate(t.Rows(0)("Fecha"))
-                          regFra.Importe = CDbl(t.Rows(0)("Importe"))
-                      End Sub)
-    End Sub
 End Module
 
 ''' <summary>Facturacion > Recibos (frmFraRecibos).</summary>
@@ -102,7 +70,7 @@ Public Class RecibosTests
         Ui.Run(Sub() f.btnMostrar.PerformClick())
         Assert.Equal(3, Ui.Run(Function() f.dgvRecibos.RowCount))
         Assert.Equal("371,50", Ui.Run(Function() f.lblImporte.Text))
-        Cobros.ElegirCliente(2)
+        Listados.ElegirEnListado("Codigo", "000000002")
         Ui.Run(Sub()
                    f.btnListClientes.PerformClick()
                    f.chkCliente.Checked = True
@@ -111,7 +79,7 @@ Public Class RecibosTests
         Assert.Equal(2, Ui.Run(Function() f.dgvRecibos.RowCount))
         Assert.Equal("Talleres Ebro SL", Ui.Run(Function() f.txtCliente.Text))
         ' Factura 2 con vencimiento en Junio: solo el segundo plazo
-        Cobros.ElegirFactura(2)
+        Listados.ElegirEnListado("Numero", "2")
         Ui.Run(Sub()
                    f.btnListFacturas.PerformClick()
                    f.chkCliente.Checked = False
@@ -136,7 +104,7 @@ Public Class RecibosTests
                                                SelectItem = True
                                                c.Close()
                                            End Sub)
-        Cobros.ElegirEstado(1)
+        Listados.ElegirEnListado("Nombre", "Pendiente")
         Ui.Run(Sub()
                    Cobros.Pulsar(f.mnuRecNuevo)
                    Cobros.Pulsar(f.mnuRecListCliente)
@@ -163,8 +131,8 @@ Public Class RecibosTests
     <Fact>
     Public Sub NuevoFraListadoPreparaElReciboDeLaFacturaYLoGuarda()
         Dim f = Abrir()
-        Cobros.ElegirFactura(2)
-        Cobros.ElegirEstado(1)
+        Listados.ElegirEnListado("Numero", "2")
+        Listados.ElegirEnListado("Nombre", "Pendiente")
         Ui.Run(Sub()
                    Cobros.Pulsar(f.mnuRecNuevoFraL)
                    Cobros.Pulsar(f.mnuRecListER)
@@ -222,6 +190,7 @@ Public Class RecibosTests
     <Fact>
     Public Sub ImpReciboPasaElReciboActivoAImpresos()
         Dim f = Abrir()
+        Ui.AlAbrir(Of PrintPreviewDialog)(Sub(d) d.Close())
         Ui.Run(Sub()
                    f.btnMostrar.PerformClick()
                    f.dgvRecibos.CurrentCell = f.dgvRecibos("Numero", 1)
@@ -237,7 +206,7 @@ Public Class RecibosTests
     Public Sub SeleccionadosImpresosYEstadoFiltranPorLoGuardadoEnLaLista()
         Dim f = Abrir()
         Db.Exec("INSERT INTO EstRec (ER_Id, Nombre) VALUES (2, 'Cobrado')")
-        Cobros.ElegirEstado(2)
+        Listados.ElegirEnListado("Nombre", "Cobrado")
         Ui.Run(Sub()
                    f.btnMostrar.PerformClick()
                    f.dgvRecibos("Sel", 0).Value = True
@@ -264,7 +233,7 @@ Public Class RecibosTests
                                                       End Function)
         Assert.Equal("FRA 0001/1", lista(f.chkSelec))
         Assert.Equal("FRA 0002/1", lista(f.chkImpresos))
-        Cobros.ElegirEstado(2)
+        Listados.ElegirEnListado("Nombre", "Cobrado")
         Ui.Run(Sub() f.btnListEstado.PerformClick())
         Assert.Equal("FRA 0002/2", lista(f.chkEstado))
     End Sub

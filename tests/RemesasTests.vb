@@ -20,15 +20,8 @@ Public Class RemesasTests
 
     ''' <summary>Nueva remesa con la cuenta de la empresa, el estado y el nombre automatico.</summary>
     Private Sub Nueva(ByVal f As frmFraRemesas)
-        Dim t = Db.Tabla("SELECT * FROM CtaBanco WHERE CtaBanco_Id = 1")
-        Cobros.ElegirEnLista(Sub()
-                                 regCtaBanco.CtaBanco_Id = 1
-                                 regCtaBanco.Banco = CStr(t.Rows(0)("Banco"))
-                                 regCtaBanco.BIC = CStr(t.Rows(0)("BIC"))
-                                 regCtaBanco.IBAN = CStr(t.Rows(0)("IBAN"))
-                                 regCtaBanco.SufijoRecibos = CStr(t.Rows(0)("SufijoRecibos"))
-                             End Sub)
-        Cobros.ElegirEstado(1)
+        Listados.ElegirEnListado("IBAN", "ES9121000418450200051332")
+        Listados.ElegirEnListado("Nombre", "Pendiente")
         Ui.Run(Sub()
                    f.TabControl1.SelectedIndex = 1
                    Cobros.Pulsar(f.mnuRecNuevo)
@@ -67,6 +60,7 @@ Public Class RemesasTests
         Assert.Equal("FRA 0001/1,FRA 0002/2", String.Join(",", Db.Tabla("SELECT Numero, NPlazo FROM Recibos WHERE Rem_Id = @p0 ORDER BY Vto", rem1.Rows(0)("Rem_Id")).Rows.Cast(Of DataRow).Select(Function(r) r("Numero") & "/" & r("NPlazo"))))
         Assert.Equal(New String() {"La conexion esta abierta a la Base de Datos : BD01", "¿Desea Guardar los Datos?"}, Ui.Mensajes.ToArray())
         ' Imprimir > Remesa pasa la remesa activa a Impresos
+        Ui.AlAbrir(Of PrintPreviewDialog)(Sub(d) d.Close())
         Ui.Run(Sub() f.mnuImprRemesa.PerformClick())
         Dim imp = Ui.Run(Function() Global.MDIFra.My.MyProject.Forms.frmFraImpresos)
         Assert.Equal("BancoRemesa", imp.PrintDoc)
