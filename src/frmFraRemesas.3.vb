@@ -234,6 +234,10 @@ Partial Public Class frmFraRemesas
         dtRec = dsBase.Tables("Recibos").Clone
         dtRec.TableName = "Rec"
 
+        ' Mono rebuilds a bound grid's columns when its handle is created. For this grid, on a
+        ' tab page not yet shown, that would come later and undo the column settings below, so
+        ' the handle is created first.
+        Dim hRecibos As IntPtr = dgvRecibos.Handle
         'vincular origen de datos
         dgvRecibos.DataSource = dsBase
         dgvRecibos.DataMember = dsBase.Tables("Recibos").TableName

@@ -48,6 +48,8 @@ Public Class RemesasTests
         Dim f = Abrir()
         Nueva(f)
         MoverSel(f, "FRA 0001/1", "FRA 0002/2")
+        ' La lista de la pestaña Recibos con sus columnas (Mono las rehace al mostrar la pestaña)
+        Assert.False(Ui.Run(Function() f.dgvRecibos.Columns("Rec_Id").Visible OrElse Not f.dgvRecibos.Columns("Importe").ReadOnly))
         Assert.Equal("2", Ui.Run(Function() f.lblRemNumRecibos.Text))
         Assert.Equal("246,25", Ui.Run(Function() f.lblRemImporte.Text))
         Ui.Run(Sub() Cobros.Pulsar(f.mnuRecGuardar))
