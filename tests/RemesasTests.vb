@@ -181,4 +181,32 @@ Public Class RemesasTests
         Assert.Contains(Ui.Mensajes, Function(m) m.Contains("DBNull"))
         Assert.DoesNotContain(Ui.Mensajes, Function(m) m.Contains("se ha creado"))
     End Sub
+
+    <Fact>
+    Public Sub NuevoDatGuardaOtraRemesaConLaMismaCuentaYEstado()
+        Dim f = Abrir()
+        Nueva(f)
+        MoverSel(f, "FRA 0001/1")
+        Ui.Run(Sub()
+                   Cobros.Pulsar(f.mnuRecGuardar)
+                   f.TabControl1.SelectedIndex = 1
+                   Cobros.Pulsar(f.mnuRecNuevoDat)
+                   f.chkRemFinanciada.Checked = True
+                   f.btnRemNombre.PerformClick()
+               End Sub)
+        Assert.Equal(0, Ui.Run(Function() f.dgvRecRem.RowCount))
+        ' Borrar Todo vacia la remesa antes de elegir sus recibos
+        MoverSel(f, "FRA 0002/1", "FRA 0002/2")
+        Ui.Run(Sub()
+                   Cobros.Pulsar(f.mnuDetBorrarTodo)
+                   f.dgvRecibos.CurrentCell = f.dgvRecibos("Numero", 2)
+                   Cobros.Pulsar(f.mnuDetMovArriba)
+                   Cobros.Pulsar(f.mnuRecGuardar)
+               End Sub)
+        Dim r = Db.Tabla("SELECT Numero, NumRec, Importe, CtaBanco_Id, ER_Id, Financiada FROM Remesas ORDER BY Rem_Id")
+        Assert.Equal(2, r.Rows.Count)
+        Assert.StartsWith("FSDD", CStr(r.Rows(1)("Numero")))
+        Assert.Equal("1|125,25|1|1|True", String.Join("|", r.Rows(1).ItemArray.Skip(1)))
+        Assert.Equal("1,,2", String.Join(",", Db.Tabla("SELECT Rem_Id FROM Recibos ORDER BY Vto").Rows.Cast(Of DataRow).Select(Function(x) x(0).ToString())))
+    End Sub
 End Class
