@@ -16,7 +16,9 @@ Public Module Cobros
 
     Public Sub Sembrar()
         Db.Exec("INSERT INTO CtaBanco (Banco, BIC, IBAN, SufijoRecibos) VALUES ('Banco Rioja', 'CAZRES2ZXXX', 'ES9121000418450200051332', '001')")
-        Dim cli = "INSERT INTO Clientes (Codigo, Cuenta, Nombre, Direccion, CodPostal, Poblacion, Provincia, NIF, Banco, BIC, IBAN, MandatoRef, MandatoFecha, CliAsJuridica) VALUES (@p0, @p1, @p1, @p2, '26001', 'LOGROÑO', 'LA RIOJA', @p3, @p4, @p5, @p6, @p7, @p8, @p9)"
+        ' Todas las columnas, como las deja la ficha de clientes
+        Dim cli = "INSERT INTO Clientes (Codigo, Cuenta, Nombre, Apellido1, Apellido2, Direccion, CodPostal, Poblacion, Provincia, NIF, Telefono1, Telefono2, WWW, Email, Banco, BIC, IBAN, MandatoRef, MandatoFecha, FP_Id, RIva_Id, CoIng_Id, dtCom, ImpAlbValor, NCopAlb, NCopFra, CliAsJuridica, ObservInt, ObservAlb, ObservFra) " &
+                  "VALUES (@p0, @p1, @p1, '', '', @p2, '26001', 'LOGROÑO', 'LA RIOJA', @p3, '', '', '', '', @p4, @p5, @p6, @p7, @p8, 1, 1, 1, 0, 0, 1, 1, @p9, '', '', '')"
         Db.Exec(cli, "000000001", "Ana Perez Gil", "Calle Mayor 1", "12345678Z", "Caixa", "CAIXESBBXXX", "ES7921000813610123456789", "MAND-0001", New Date(2023, 5, 10), False)
         Db.Exec(cli, "000000002", "Talleres Ebro SL", "Poligono Cantabria 7", "B26000000", "Santander", "BSCHESMMXXX", "ES6000491500051234567892", "MAND-0002", New Date(2022, 11, 2), True)
         Db.Exec("INSERT INTO Facturas (Numero, Fecha, Cl_Id, Base, IVA, Importe, Sel, Impr, Conta) VALUES (1, @p0, 1, 100, 21, 121, 0, 0, 0), (2, @p1, 2, 207.02, 21, 250.5, 0, 0, 0)", F(3, 1), F(4, 15))
@@ -26,10 +28,6 @@ Public Module Cobros
         Db.Exec(rec, "FRA 0002", 2, 2, 125.25, F(4, 15), F(6, 15), 2, 2)
     End Sub
 
-    ''' <summary>
-    ''' Lo que hace el usuario en el listado de seleccion mientras frmFraListados no esta en main:
-    ''' deja el registro elegido en la variable global y SelectItem, y lo cierra.
-    ''' </summary>
     ''' <summary>
     ''' Un clic en un boton de barra: en Mono PerformClick solo levanta el Click del boton; el clic del
     ''' raton levanta ademas ItemClicked de la barra (ToolStrip.OnMouseUp), que es lo que usa el programa.
@@ -100,9 +98,8 @@ Public Class RecibosTests
         Dim f = Abrir()
         ' La ficha de clientes como listado (Tag = "Salir"): el usuario elige a Ana y pulsa Aceptar
         Ui.AlAbrir(Of frmFraFichaClientes)(Sub(c)
-                                               regCli = New datCli With {.Cl_Id = 1, .Cuenta = "Ana Perez Gil", .NIF = "12345678Z", .IBAN = "ES7921000813610123456789"}
-                                               SelectItem = True
-                                               c.Close()
+                                               c.dgvList.CurrentCell = c.dgvList("Cuenta", 0)
+                                               Cobros.Pulsar(c.ToolStrip1.Items.Cast(Of ToolStripItem).First(Function(b) b.Text = "Aceptar"))
                                            End Sub)
         Listados.ElegirEnListado("Nombre", "Pendiente")
         Ui.Run(Sub()
