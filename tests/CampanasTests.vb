@@ -52,11 +52,17 @@ Public Class CampanasTests
         Pulsar(f.mnuDetListProd)
     End Sub
 
-    ''' <summary>Un tipo de Iva General (21 %), la familia VARIOS y dos productos, despues de conectar.</summary>
-    Public Shared Sub Productos()
-        Db.Exec("INSERT INTO Iva (Nombre, Iva, Rec, Bloq) VALUES ('General', 21, 5.2, 0)")
-        Db.Exec("INSERT INTO Familias (Nombre, Bloq) VALUES ('VARIOS', 0)")
-        Db.Exec("INSERT INTO Productos (Codigo, Nombre, Unidades, Precio, Dto, Iva_Id, Fam_Id, Bloq) VALUES ('000000001', 'Tornillos', 1, 10, 0, 2, 2, 0), ('000000002', 'Libros', 2, 12.5, 0, 2, 2, 0)")
+    ''' <summary>
+    ''' Antes de conectar (AbrirBaseDatos carga entonces los tipos de Iva): las filas 1 que el
+    ''' crearia, un Iva General (21 %), la familia VARIOS y dos productos.
+    ''' </summary>
+    Private Shared Sub ArrancarConProductos()
+        Db.Reset()
+        Db.Exec("INSERT INTO Iva (Iva_Id, Nombre, Iva, Rec, Bloq) VALUES (1, 'Exento', 0, 0, 1), (2, 'General', 21, 5.2, 0)")
+        Db.Exec("INSERT INTO Familias (Fam_Id, Nombre, Bloq) VALUES (1, 'TEXT', 1), (2, 'VARIOS', 0)")
+        Db.Exec("INSERT INTO Productos (Prod_Id, Codigo, Nombre, Unidades, Precio, Dto, Iva_Id, Fam_Id, Bloq) VALUES " &
+                "(1, 'TXT000000', 'TEXTO', 0, 0, 0, 1, 1, 1), (2, '000000001', 'Tornillos', 1, 10, 0, 2, 2, 0), (3, '000000002', 'Libros', 2, 12.5, 0, 2, 2, 0)")
+        Db.Arrancar(reiniciar:=False)
     End Sub
 
     Private Function Lineas() As String
@@ -65,8 +71,7 @@ Public Class CampanasTests
 
     <Fact>
     Public Sub UnaCampañaNuevaSeGuardaConSusLineasEnOrden()
-        Db.Arrancar()
-        Productos()
+        ArrancarConProductos()
         EnCampañas(Sub(f)
                        Pulsar(f.mnuFichaNuevo)
                        f.txtNombre.Text = "Navidad"
@@ -114,5 +119,35 @@ Public Class CampanasTests
         Assert.Equal("Navidad", CStr(Db.Valor("SELECT GROUP_CONCAT(Nombre) FROM CFra")))
         Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM CDFra")))
         Assert.Equal({"¿Desea Guardar los cambios?", "¿Desea Eliminar la Campaña?"}, Ui.Mensajes.Skip(1).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' En la factura, "Añadir Campañas Activas" añade las lineas de las campañas con Doc F o T (no
+    ''' la de Doc vacio) y los totales las cuentan; "Listado de Campañas" añade la elegida.
+    ''' </summary>
+    <Fact>
+    Public Sub LasLineasDeLaCampañaLleganALaFactura()
+        ArrancarConProductos()
+        Db.Exec("INSERT INTO CFra (Nombre, Doc) VALUES ('Navidad', 'F'), ('Verano', '')")
+        Dim linea = "INSERT INTO CDFra (CFra_Id, Linea, Fam_Id, Prod_Id, Concepto, Unidades, Precio, Dto, Importe, Iva_Id, Doc) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, 'T')"
+        Db.Exec(linea, 1, 1, 1, 1, "Felices fiestas", 0, 0, 0, 0, 1)
+        Db.Exec(linea, 1, 2, 2, 2, "Tornillos", 3, 10, 10, 27, 2)
+        Db.Exec(linea, 1, 3, 2, 3, "Libros", 2, 12.5, 0, 25, 2)
+        Db.Exec(linea, 2, 1, 2, 2, "Tornillos", 1, 10, 0, 10, 2)
+        Dim f = Ui.Run(Function()
+                           Global.MDIFra.My.MyProject.Forms.MDIFra.mnuFactFacturas.PerformClick()
+                           Return Global.MDIFra.My.MyProject.Forms.frmFraFactura
+                       End Function)
+        Dim lineas = Function() Ui.Run(Function() String.Join("; ", f.dgvDetalles.Rows.Cast(Of DataGridViewRow)().Where(Function(r) CStr(r.Cells("Concepto").Value & "") <> "").Select(Function(r) r.Cells("Concepto").Value & " " & r.Cells("Importe").Value)))
+        Dim totales = Function() Ui.Run(Function() f.lblBaseImponible.Text & " " & f.lblIva.Text & " " & f.lblTotalFra.Text)
+
+        Ui.Run(Sub() Pulsar(f.mnuDetProcCampañas))
+        Assert.Equal("Felices fiestas ; Tornillos 27; Libros 25", lineas())
+        Assert.Equal("52,00 10,92 62,92", totales())
+
+        Listados.ElegirEnListado("Nombre", "Verano")
+        Ui.Run(Sub() Pulsar(f.mnuDetListCampañas))
+        Assert.Equal("Felices fiestas ; Tornillos 27; Libros 25; Tornillos 10", lineas())
+        Assert.Equal("62,00 13,02 75,02", totales())
     End Sub
 End Class

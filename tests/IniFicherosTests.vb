@@ -97,7 +97,8 @@ Public Class IniFicherosTests
     <Fact>
     Public Sub TemporalesVaciaFacturasAlbaranesLineasRecibosYLibrosYDejaLosClientes()
         Db.Arrancar()
-        Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Nombre) VALUES ('000000001', 'Uno', 'Uno')")
+        Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Nombre, Apellido1, Apellido2, Direccion, CodPostal, Poblacion, Provincia, NIF, Telefono1, Telefono2, WWW, Email, Banco, BIC, IBAN, MandatoRef, MandatoFecha, FP_Id, RIva_Id, CoIng_Id, dtCom, ImpAlbValor, NCopAlb, NCopFra, CliAsJuridica, ObservInt, ObservAlb, ObservFra) " &
+                "VALUES ('000000001', 'Uno', 'Uno', '', '', '', '', '', '', '11111111H', '', '', '', '', '', '', '', '', '2026-01-01', 1, 1, 1, 0, 0, 1, 1, 1, '', '', '')")
         Db.Exec("INSERT INTO Albaranes (Numero, Fecha, Cl_Id, FraNum) VALUES (1, '2024-01-10', 1, 1)")
         Db.Exec("INSERT INTO Facturas (Numero, Fecha, Cl_Id) VALUES (1, '2024-01-10', 1)")
         Db.Exec("INSERT INTO Detalles (LineaAlb, LineaFra, Concepto, Fra_Id, Alb_Id) VALUES (1, 1, 'Linea', 1, 1)")
@@ -106,11 +107,25 @@ Public Class IniFicherosTests
         Db.Exec("INSERT INTO LIIva (LibIng_Id, Iva_Id) VALUES (1, 1)")
         Db.Exec("INSERT INTO LibGastos (Numero, Pr_Id) VALUES ('1', 1)")
         Db.Exec("INSERT INTO LGIva (LibGas_Id, Iva_Id) VALUES (1, 1)")
-        Inicializar(Function(f) f.grpTemporales, Function(f) f.btnBorrarFTemporales)
+        Inicializar(Function(v) v.grpTemporales, Function(v) v.btnBorrarFTemporales)
         For Each t In {"Albaranes", "Facturas", "Detalles", "Recibos", "LibIngresos", "LIIva", "LibGastos", "LGIva"}
             Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM " & t)))
         Next
         Assert.Equal("Uno", Nombres("Clientes"))
+
+        ' Con la conexion de nuevo, la factura nueva es la 1 y se guarda para el cliente que queda
+        Reconectar()
+        Dim f = Ui.Run(Function()
+                           Global.MDIFra.My.MyProject.Forms.MDIFra.mnuFactFacturas.PerformClick()
+                           Return Global.MDIFra.My.MyProject.Forms.frmFraFactura
+                       End Function)
+        Ui.AlAbrir(Of frmFraFichaClientes)(Sub(c) CampanasTests.Pulsar(c.ToolStrip1.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Aceptar")))
+        Ui.Run(Sub()
+                   f.btnListClientes.PerformClick()
+                   CampanasTests.Escribir(f.dgvDetalles, "Concepto", 0, "Primera factura")
+                   CampanasTests.Pulsar(f.mnuFichaGuardar)
+               End Sub)
+        Assert.Equal("1 1 1 Primera factura", String.Join(" ", Db.Tabla("SELECT Facturas.Fra_Id, Facturas.Numero, Facturas.Cl_Id, Detalles.Concepto FROM Facturas INNER JOIN Detalles ON Facturas.Fra_Id = Detalles.Fra_Id").Rows(0).ItemArray))
     End Sub
 
     ''' <summary>Contestar No no borra; sin casillas marcadas, tras confirmar, avisa y no borra.</summary>
