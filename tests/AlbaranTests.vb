@@ -28,16 +28,6 @@ Public Class AlbaranTests
         Ui.Run(Sub() AbrirBaseDatos())
     End Sub
 
-    ''' <summary>
-    ''' Pulsa el boton de la barra con ese Text. Bajo Mono, ToolStripItem.PerformClick no levanta el
-    ''' ItemClicked de la barra, que es donde el programa atiende sus botones; un clic de raton si.
-    ''' </summary>
-    Public Shared Sub Pulsar(ByVal barra As ToolStrip, ByVal texto As String)
-        Dim boton = barra.Items.Cast(Of ToolStripItem)().First(Function(b) b.Text = texto)
-        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(barra, {New ToolStripItemClickedEventArgs(boton)})
-    End Sub
-
     Private Function Ventana() As frmFraAlbaran
         Return Ui.Run(Function()
                           Global.MDIFra.My.MyProject.Forms.MDIFra.mnuFactAlbaranes.PerformClick()

@@ -7,14 +7,6 @@ Public Class CampanasTests
         Db.Cerrar()
     End Sub
 
-    ''' <summary>
-    ''' Pulsa un boton de barra como el raton: Mono no lanza ItemClicked de la barra con PerformClick,
-    ''' asi que se lanza como lo hace su clic (ToolStrip.OnItemClicked).
-    ''' </summary>
-    Public Shared Sub Pulsar(ByVal boton As ToolStripItem)
-        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(boton.Owner, {New ToolStripItemClickedEventArgs(boton)})
-    End Sub
-
     ''' <summary>Escribe en una celda como el usuario: entra en edicion, teclea y sale (CellEndEdit).</summary>
     Public Shared Sub Escribir(ByVal g As DataGridView, ByVal columna As String, ByVal fila As Integer, ByVal texto As String)
         g.CurrentCell = g(columna, fila)

@@ -32,14 +32,6 @@ Public Class FacturaTests
                       End Function)
     End Function
 
-    ''' <summary>
-    ''' Un clic en un boton de una barra: el clic del raton llega a ItemClicked de la barra, que es
-    ''' lo que el programa maneja (PerformClick de Mono solo lanza el Click del boton).
-    ''' </summary>
-    Private Shared Sub Pulsar(ByVal boton As ToolStripItem)
-        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(boton.Owner, {New ToolStripItemClickedEventArgs(boton)})
-    End Sub
-
     ''' <summary>El cliente se elige en su ficha (Tag "Salir"): su fila y Aceptar.</summary>
     Private Sub ElegirCliente(ByVal f As frmFraFactura, ByVal codigo As String)
         Ui.AlAbrir(Of frmFraFichaClientes)(Sub(c)

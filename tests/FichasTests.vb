@@ -17,14 +17,8 @@ Public Class FichasTests
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(caja, {New KeyEventArgs(Keys.A)})
     End Sub
 
-    ''' <summary>Pulsa el boton de la barra con ese texto (el clic llega a ItemClicked, como con el raton).</summary>
-    Private Shared Sub Pulsar(ByVal barra As ToolStrip, ByVal texto As String)
-        Dim boton = barra.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = texto)
-        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(barra, {New ToolStripItemClickedEventArgs(boton)})
-    End Sub
-
     Private Shared Sub Pulsar(ByVal f As Form, ByVal texto As String)
-        Pulsar(Ui.Todos(f).OfType(Of ToolStrip)().First(Function(b) b.Name = "ToolStrip1"), texto)
+        Ui.Pulsar(Ui.Todos(f).OfType(Of ToolStrip)().First(Function(b) b.Name = "ToolStrip1"), texto)
     End Sub
 
     ''' <summary>
@@ -61,15 +55,15 @@ Public Class FichasTests
             Sub(f)
                 Escribir(f.txtNombre, "Talleres Rioja")
                 Pulsar(f, "Guardar")
-                Pulsar(f.ToolStrip2, "Nuevo")
+                Ui.Pulsar(f.ToolStrip2, "Nuevo")
                 f.txtBanco.Text = "Banco Uno" : f.txtBIC.Text = "BANCESMMXXX" : f.txtIBAN.Text = "ES7620770024003102575766" : f.txtSufijoRecibos.Text = "000"
-                Pulsar(f.ToolStrip2, "Guardar")
+                Ui.Pulsar(f.ToolStrip2, "Guardar")
                 ' La cuenta nueva ya guardada se corrige en su fila: no se anade otra
                 f.dgvCtaBanco.CurrentCell = f.dgvCtaBanco("Banco", 0)
                 f.txtBanco.Text = "Banco Uno Rioja"
-                Pulsar(f.ToolStrip2, "Guardar")
+                Ui.Pulsar(f.ToolStrip2, "Guardar")
                 Assert.Equal("Banco Uno Rioja", CStr(Db.Valor("SELECT GROUP_CONCAT(Banco) FROM CtaBanco")))
-                Pulsar(f.ToolStrip2, "Eliminar")
+                Ui.Pulsar(f.ToolStrip2, "Eliminar")
                 Pulsar(f, "Salir")
             End Sub)
         Assert.Equal("Talleres Rioja Ap1 Ap2", CStr(Db.Valor("SELECT Cuenta FROM Empresa")))

@@ -85,11 +85,11 @@ Public Class IniFicherosTests
         ' Con la base vaciada y la conexion de nuevo, se hace una campaña con una linea de texto
         Reconectar()
         CampanasTests.EnCampañas(Sub(f)
-                                     CampanasTests.Pulsar(f.mnuFichaNuevo)
+                                     Ui.Pulsar(f.mnuFichaNuevo)
                                      f.txtNombre.Text = "Nueva"
                                      CampanasTests.Escribir(f.dgvDetalles, "Concepto", 0, "Texto")
                                      Ui.Respuestas.Enqueue(DialogResult.Yes)
-                                     CampanasTests.Pulsar(f.mnuFichaGuardar)
+                                     Ui.Pulsar(f.mnuFichaGuardar)
                                  End Sub)
         Assert.Equal("1 Nueva 1 TEXTO", String.Join(" ", Db.Tabla("SELECT CFra.CFra_Id, CFra.Nombre, CDFra.Linea, Productos.Nombre FROM CFra INNER JOIN CDFra ON CFra.CFra_Id = CDFra.CFra_Id INNER JOIN Productos ON CDFra.Prod_Id = Productos.Prod_Id").Rows(0).ItemArray))
     End Sub
@@ -119,11 +119,11 @@ Public Class IniFicherosTests
                            Global.MDIFra.My.MyProject.Forms.MDIFra.mnuFactFacturas.PerformClick()
                            Return Global.MDIFra.My.MyProject.Forms.frmFraFactura
                        End Function)
-        Ui.AlAbrir(Of frmFraFichaClientes)(Sub(c) CampanasTests.Pulsar(c.ToolStrip1.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Aceptar")))
+        Ui.AlAbrir(Of frmFraFichaClientes)(Sub(c) Ui.Pulsar(c.ToolStrip1.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Aceptar")))
         Ui.Run(Sub()
                    f.btnListClientes.PerformClick()
                    CampanasTests.Escribir(f.dgvDetalles, "Concepto", 0, "Primera factura")
-                   CampanasTests.Pulsar(f.mnuFichaGuardar)
+                   Ui.Pulsar(f.mnuFichaGuardar)
                End Sub)
         Assert.Equal("1 1 1 Primera factura", String.Join(" ", Db.Tabla("SELECT Facturas.Fra_Id, Facturas.Numero, Facturas.Cl_Id, Detalles.Concepto FROM Facturas INNER JOIN Detalles ON Facturas.Fra_Id = Detalles.Fra_Id").Rows(0).ItemArray))
     End Sub

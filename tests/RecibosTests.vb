@@ -28,15 +28,6 @@ Public Module Cobros
         Db.Exec(rec, "FRA 0002", 2, 2, 125.25, F(4, 15), F(6, 15), 2, 2)
     End Sub
 
-    ''' <summary>
-    ''' Un clic en un boton de barra: en Mono PerformClick solo levanta el Click del boton; el clic del
-    ''' raton levanta ademas ItemClicked de la barra (ToolStrip.OnMouseUp), que es lo que usa el programa.
-    ''' </summary>
-    Public Sub Pulsar(ByVal boton As ToolStripItem)
-        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(boton.Owner, New Object() {New ToolStripItemClickedEventArgs(boton)})
-        boton.PerformClick()
-    End Sub
-
     Public Sub ClicCelda(ByVal dgv As DataGridView, ByVal columna As String, ByVal fila As Integer)
         dgv.CurrentCell = dgv(columna, fila)
         GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dgv, New Object() {New DataGridViewCellEventArgs(dgv.Columns(columna).Index, fila)})
@@ -99,13 +90,13 @@ Public Class RecibosTests
         ' La ficha de clientes como listado (Tag = "Salir"): el usuario elige a Ana y pulsa Aceptar
         Ui.AlAbrir(Of frmFraFichaClientes)(Sub(c)
                                                c.dgvList.CurrentCell = c.dgvList("Cuenta", 0)
-                                               Cobros.Pulsar(c.ToolStrip1.Items.Cast(Of ToolStripItem).First(Function(b) b.Text = "Aceptar"))
+                                               Ui.Pulsar(c.ToolStrip1.Items.Cast(Of ToolStripItem).First(Function(b) b.Text = "Aceptar"))
                                            End Sub)
         Listados.ElegirEnListado("Nombre", "Pendiente")
         Ui.Run(Sub()
-                   Cobros.Pulsar(f.mnuRecNuevo)
-                   Cobros.Pulsar(f.mnuRecListCliente)
-                   Cobros.Pulsar(f.mnuRecListER)
+                   Ui.Pulsar(f.mnuRecNuevo)
+                   Ui.Pulsar(f.mnuRecListCliente)
+                   Ui.Pulsar(f.mnuRecListER)
                    f.rNumero.Text = "MAN 0001"
                    f.rNPlazo.Text = "1"
                    f.rTPlazo.Text = "1"
@@ -113,7 +104,7 @@ Public Class RecibosTests
                    f.rImporte.Text = "45,60"
                    f.rFecha.Text = "10/02/" & Cobros.Año
                    f.rVto.Text = "10/03/" & Cobros.Año
-                   Cobros.Pulsar(f.mnuRecGuardar)
+                   Ui.Pulsar(f.mnuRecGuardar)
                End Sub)
         Assert.Equal("Ana Perez Gil", Ui.Run(Function() f.rCliNombre.Text))
         Dim t = Db.Tabla("SELECT * FROM Recibos WHERE Numero = 'MAN 0001'")
@@ -131,13 +122,13 @@ Public Class RecibosTests
         Listados.ElegirEnListado("Numero", "2")
         Listados.ElegirEnListado("Nombre", "Pendiente")
         Ui.Run(Sub()
-                   Cobros.Pulsar(f.mnuRecNuevoFraL)
-                   Cobros.Pulsar(f.mnuRecListER)
+                   Ui.Pulsar(f.mnuRecNuevoFraL)
+                   Ui.Pulsar(f.mnuRecListER)
                End Sub)
         Assert.Equal("FRA 0002", Ui.Run(Function() f.rNumero.Text))
         Assert.Equal("Talleres Ebro SL", Ui.Run(Function() f.rCliNombre.Text))
         Assert.Equal("ES6000491500051234567892", Ui.Run(Function() f.rIBAN.Text))
-        Ui.Run(Sub() Cobros.Pulsar(f.mnuRecGuardar))
+        Ui.Run(Sub() Ui.Pulsar(f.mnuRecGuardar))
         Assert.Equal(3L, CLng(Db.Valor("SELECT COUNT(*) FROM Recibos WHERE Fra_Id = 2")))
         Assert.Empty(Ui.Mensajes.Where(Function(m) Not m.StartsWith("La conexion")))
     End Sub
@@ -148,13 +139,13 @@ Public Class RecibosTests
         Ui.Run(Sub()
                    f.btnMostrar.PerformClick()
                    Cobros.ClicCelda(f.dgvRecibos, "Numero", 0)
-                   Cobros.Pulsar(f.mnuRecNuevoFra)
+                   Ui.Pulsar(f.mnuRecNuevoFra)
                    f.rNPlazo.Text = "2"
                    f.rTPlazo.Text = "2"
-                   Cobros.Pulsar(f.mnuRecGuardar)
-                   Cobros.Pulsar(f.mnuRecNuevoDat)
+                   Ui.Pulsar(f.mnuRecGuardar)
+                   Ui.Pulsar(f.mnuRecNuevoDat)
                    f.rNumero.Text = "MAN 0002"
-                   Cobros.Pulsar(f.mnuRecGuardar)
+                   Ui.Pulsar(f.mnuRecGuardar)
                End Sub)
         Dim t = Db.Tabla("SELECT Numero, Fra_Id, Cl_Id, NPlazo, Importe FROM Recibos WHERE Rec_Id > 3 ORDER BY Rec_Id")
         Assert.Equal("FRA 0001|1|1|2|121", String.Join("|", t.Rows(0).ItemArray))

@@ -112,6 +112,20 @@ Public Module Ui
         If boton IsNot Nothing Then boton.PerformClick() Else caja.Close()
     End Sub
 
+    ''' <summary>
+    ''' Un clic de raton en un boton de barra: levanta el ItemClicked de la barra, donde el programa
+    ''' atiende sus botones (en Mono PerformClick no lo levanta), y el Click del boton.
+    ''' </summary>
+    Public Sub Pulsar(ByVal boton As ToolStripItem)
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(boton.Owner, {New ToolStripItemClickedEventArgs(boton)})
+        boton.PerformClick()
+    End Sub
+
+    ''' <summary>Pulsa el boton de la barra que tiene ese texto.</summary>
+    Public Sub Pulsar(ByVal barra As ToolStrip, ByVal texto As String)
+        Pulsar(barra.Items.Cast(Of ToolStripItem)().First(Function(b) b.Text = texto))
+    End Sub
+
     Public Function Todos(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(h) {h}.Concat(Todos(h)))
     End Function
