@@ -53,6 +53,8 @@ Public Class frmFraImpresos
     Const ANCHO As Integer = 727
     'Las columnas van en centesimas de pulgada; K las pasa a las unidades de la pagina
     Dim K As Single = 1
+    'El texto se dibuja a escala de su tamaño (ver PrintDocument1_PrintPage)
+    Dim mEscala As Single = 1
     Const IMP As String = "#,##0.00"
     'Columnas de las lineas de factura y albaran, y de los totales
     ReadOnly CLIN() As Integer = {0, 75, 75, 275, 350, -80, 430, -75, 505, -45, 550, -105, 655, -72}
@@ -661,18 +663,24 @@ Public Class frmFraImpresos
         Dim alto As Single
         Dim i As Integer
         '------------------------------------------------------------------
-        ' En la impresora se dibuja en puntos: alli Mono pone el texto siempre en puntos, sea cual
-        ' sea PageUnit. La vista previa dibuja en las unidades por defecto (centesimas de pulgada).
+        ' En la impresora se dibuja en puntos. Mono dibuja alli el texto mayor que su tamaño (como en
+        ' pixeles de pantalla, 96 por pulgada, sobre puntos, 72): mEscala es lo que mide un texto en
+        ' puntos en la pantalla entre lo que mide en la impresora, y vale 1 en la que lo dibuja a su
+        ' tamaño. La vista previa dibuja en las unidades por defecto (centesimas de pulgada).
         If TypeOf PrintDocument1.PrintController Is StandardPrintController Then
             e.Graphics.PageUnit = GraphicsUnit.Point
             K = 0.72F
+            Using bmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(bmp)
+                mEscala = g.MeasureString("Página 0123456789", fTitulo).Width * 72 / g.DpiX / e.Graphics.MeasureString("Página 0123456789", fTitulo).Width
+            End Using
         Else
             K = 1
+            mEscala = 1
         End If
         x = e.MarginBounds.Left * K
         y = e.MarginBounds.Top * K
         mPagina += 1
-        e.Graphics.DrawString("Página " & mPagina, fPequeña, Brushes.Black, x + (ANCHO - 40) * K, (e.MarginBounds.Bottom + 14) * K)
+        e.Graphics.DrawString("Página " & mPagina, Letra(fPequeña), Brushes.Black, x + (ANCHO - 40) * K, (e.MarginBounds.Bottom + 14) * K)
         If mPos > 0 AndAlso mPos < mRenglones.Count AndAlso Not mRenglones(mPos).Salto AndAlso mRenglones(mPos).Cab IsNot Nothing Then
             For Each r In mRenglones(mPos).Cab
                 y = Dibujar(e.Graphics, r, x, y)
@@ -698,8 +706,14 @@ Public Class frmFraImpresos
     ''' <summary>Alto del renglon, en puntos.</summary>
     Private Function AltoRenglon(ByVal g As Graphics, ByVal r As Renglon) As Single
         If r.Caja Then Return r.Alto * K
-        If r.Parrafo Then Return g.MeasureString(r.Textos(0), r.Fuente, CInt(ANCHO * K)).Height + 2
+        If r.Parrafo Then Return g.MeasureString(r.Textos(0), Letra(r.Fuente), CInt(ANCHO * K)).Height + 2
         Return r.Fuente.GetHeight(g) * (r.Textos.Max(Function(t) t.Split(CChar(vbLf)).Length)) + 1
+    End Function
+
+    ''' <summary>La fuente f a escala (mEscala): con ella el texto sale en la impresora del tamaño de f.</summary>
+    Private Function Letra(ByVal f As Font) As Font
+        If mEscala = 1 Then Return f
+        Return New Font(f.FontFamily, f.Size * mEscala, f.Style)
     End Function
 
     Private Function Dibujar(ByVal g As Graphics, ByVal r As Renglon, ByVal x As Single, ByVal y As Single) As Single
@@ -717,12 +731,12 @@ Public Class frmFraImpresos
             If r.Caja Then
                 g.DrawRectangle(Pens.Black, rc.X, rc.Y, rc.Width, rc.Height)
                 If texto.Contains(vbLf) Then
-                    g.DrawString(texto.Substring(texto.IndexOf(vbLf) + 1), r.Fuente, Brushes.Black, New RectangleF(rc.X + 3 * K, rc.Y + 10 * K, rc.Width - 6 * K, rc.Height - 6 * K), sf)
+                    g.DrawString(texto.Substring(texto.IndexOf(vbLf) + 1), Letra(r.Fuente), Brushes.Black, New RectangleF(rc.X + 3 * K, rc.Y + 10 * K, rc.Width - 6 * K, rc.Height - 6 * K), sf)
                     texto = texto.Substring(0, texto.IndexOf(vbLf))
                 End If
-                g.DrawString(texto, fPequeña, Brushes.Black, New RectangleF(rc.X + 3 * K, rc.Y + 1 * K, rc.Width - 6 * K, 11 * K), sf)
+                g.DrawString(texto, Letra(fPequeña), Brushes.Black, New RectangleF(rc.X + 3 * K, rc.Y + 1 * K, rc.Width - 6 * K, 11 * K), sf)
             ElseIf texto <> "" Then
-                g.DrawString(texto, r.Fuente, Brushes.Black, New RectangleF(rc.X + 2 * K, rc.Y, rc.Width - 4 * K, rc.Height + 6 * K), sf)
+                g.DrawString(texto, Letra(r.Fuente), Brushes.Black, New RectangleF(rc.X + 2 * K, rc.Y, rc.Width - 4 * K, rc.Height + 6 * K), sf)
             End If
         Next
         Return y + alto

@@ -260,13 +260,13 @@ Public Class ImpresosTests
     <Fact>
     Public Sub UnListadoLargoSigueEnMasPaginasRepitiendoLaCabecera()
         For i = 1 To 90
-            Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Poblacion) VALUES (@p0, @p1, 'SORIA')", Format(100 + i, "000000"), "Cliente " & Format(i, "000"))
+            Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Poblacion) VALUES (@p0, @p1, 'SORIA')", "430000" & Format(i, "000"), "Cliente " & Format(i, "000"))
         Next
         Dim paginas = Vista(Sub() Menu().mnuListadosClientes.PerformClick()).Split(vbFormFeed).Where(Function(p) p.Trim() <> "").ToList()
         Assert.True(paginas.Count >= 2)
         Assert.All(paginas, Sub(p) Assert.Matches("Código\s+Nombre\s+Dirección", p))
-        Assert.Contains("Cliente 090", paginas.Last())
-        Assert.Equal(92, Regex.Matches(String.Join("", paginas), "^\s*\d{6}\s", RegexOptions.Multiline).Count)
+        Assert.Matches("430000090\s+Cliente 090\s+SORIA", paginas.Last())
+        Assert.Equal(92, Regex.Matches(String.Join("", paginas), "^\s*\d{6}(\d{3})?\s", RegexOptions.Multiline).Count)
     End Sub
 
     <Fact>
