@@ -79,7 +79,7 @@ Public Class frmFraRecibos
 
         cmdInsert = New MySqlCommand
         cmdInsert.Connection = myConn
-        cmdInsert.CommandText = "INSERT INTO Recibos (Numero, Cl_Id, Fra_Id, Importe, Lugar, Fecha, Vto, NPlazo, TPlazo, Sel, Impr, ER_Id, Rem_Id, Obs) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
+        cmdInsert.CommandText = "INSERT INTO Recibos (Numero, Cl_Id, Fra_Id, LibIng_Id, Importe, Lugar, Fecha, Vto, NPlazo, TPlazo, Sel, Impr, ER_Id, Rem_Id, Obs) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
         cmdInsert.Parameters.Add("Numero", MySqlDbType.VarChar, 0, "Numero")
         cmdInsert.Parameters.Add("Cl_Id", MySqlDbType.Int32, 0, "Cl_Id")
         cmdInsert.Parameters.Add("Fra_Id", MySqlDbType.Int32, 0, "Fra_Id")
@@ -598,6 +598,7 @@ Public Class frmFraRecibos
                 If SelectItem Then
                     SelectItem = False
                     mregFra = regFra
+                    mregRec.Rec_Id = 0
                     mregRec.Fra_Id = regFra.Fra_Id
                     mregRec.Cl_Id = regFra.Cl_Id
                     ' Format pads a numeric invoice number to four digits, e.g. 27 gives "FRA
@@ -996,7 +997,7 @@ Public Class frmFraRecibos
             Exit Sub
         End If
         Try
-            mregRec.numero = ValString(rNumero.Text, 8, "")
+            mregRec.numero = ValString(rNumero.Text, 25, "")
             mregRec.NPlazo = ValCDbl(rNPlazo.Text)
             mregRec.TPlazo = ValCDbl(rTPlazo.Text)
             mregRec.Lugar = ValString(rLugar.Text, 30, "")
@@ -1071,6 +1072,7 @@ Public Class frmFraRecibos
                 dsReg.Tables.Remove("Rec")
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, , "")
         End Try
         ' Kept in its own Try because any of these objects may not exist if the first block failed
         ' early.

@@ -97,23 +97,26 @@ Public Class RecibosTests
                    Ui.Pulsar(f.mnuRecNuevo)
                    Ui.Pulsar(f.mnuRecListCliente)
                    Ui.Pulsar(f.mnuRecListER)
-                   f.rNumero.Text = "MAN 0001"
+                   f.rNumero.Text = "MANUAL 0001"
                    f.rNPlazo.Text = "1"
                    f.rTPlazo.Text = "1"
                    f.rLugar.Text = "LOGROÑO"
                    f.rImporte.Text = "45,60"
+                   ' Sin fechas no se guarda, y se avisa
+                   Ui.Pulsar(f.mnuRecGuardar)
                    f.rFecha.Text = "10/02/" & Cobros.Año
                    f.rVto.Text = "10/03/" & Cobros.Año
                    Ui.Pulsar(f.mnuRecGuardar)
                End Sub)
         Assert.Equal("Ana Perez Gil", Ui.Run(Function() f.rCliNombre.Text))
-        Dim t = Db.Tabla("SELECT * FROM Recibos WHERE Numero = 'MAN 0001'")
+        Dim t = Db.Tabla("SELECT * FROM Recibos WHERE Numero = 'MANUAL 0001'")
         Assert.Equal(1, t.Rows.Count)
         Assert.Equal(1, CInt(t.Rows(0)("Cl_Id")))
         Assert.Equal(0, CInt(t.Rows(0)("Fra_Id")))
         Assert.Equal(45.6, CDbl(t.Rows(0)("Importe")))
         Assert.Equal(Cobros.F(3, 10), CDate(t.Rows(0)("Vto")))
-        Assert.Empty(Ui.Mensajes.Where(Function(m) Not m.StartsWith("La conexion")))
+        Assert.Equal(4L, CLng(Db.Valor("SELECT COUNT(*) FROM Recibos")))
+        Assert.Single(Ui.Mensajes.Where(Function(m) Not m.StartsWith("La conexion")))
     End Sub
 
     <Fact>
@@ -121,7 +124,10 @@ Public Class RecibosTests
         Dim f = Abrir()
         Listados.ElegirEnListado("Numero", "2")
         Listados.ElegirEnListado("Nombre", "Pendiente")
+        ' Con otro recibo a la vista: el nuevo no lo sustituye
         Ui.Run(Sub()
+                   f.btnMostrar.PerformClick()
+                   Cobros.ClicCelda(f.dgvRecibos, "Numero", 0)
                    Ui.Pulsar(f.mnuRecNuevoFraL)
                    Ui.Pulsar(f.mnuRecListER)
                End Sub)
@@ -130,6 +136,7 @@ Public Class RecibosTests
         Assert.Equal("ES6000491500051234567892", Ui.Run(Function() f.rIBAN.Text))
         Ui.Run(Sub() Ui.Pulsar(f.mnuRecGuardar))
         Assert.Equal(3L, CLng(Db.Valor("SELECT COUNT(*) FROM Recibos WHERE Fra_Id = 2")))
+        Assert.Equal("FRA 0001|121", String.Join("|", Db.Tabla("SELECT Numero, Importe FROM Recibos WHERE Rec_Id = 1").Rows(0).ItemArray))
         Assert.Empty(Ui.Mensajes.Where(Function(m) Not m.StartsWith("La conexion")))
     End Sub
 
