@@ -127,7 +127,7 @@ Partial Public Class frmFraRemesas
         dgvRemesas.Columns("FechaCreacion").Visible = True
         dgvRemesas.Columns("FechaCreacion").Width = 150
         dgvRemesas.Columns("FechaCreacion").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-        dgvRemesas.Columns("FechaCreacion").DefaultCellStyle.Format = "dd/MM/yyyy hh:mm:ss"
+        dgvRemesas.Columns("FechaCreacion").DefaultCellStyle.Format = "dd/MM/yyyy HH:mm:ss"
         dgvRemesas.Columns("FechaCreacion").HeaderText = "Fecha Creaccion"
 
         dgvRemesas.Columns("Numero").Visible = True

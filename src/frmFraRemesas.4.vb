@@ -67,9 +67,9 @@ Partial Public Class frmFraRemesas
                                 strMensaje = "El Recibo " & drDBRec("Numero") & " ya ha sido Remesado y no se puede incluir en otra Remesa" & vbCrLf & vbCrLf
                                 strMensaje &= "Puede Duplicar el Recibo si necesita volver a remesarlo"
                                 MsgBox(strMensaje)
-                                ' Leaving here keeps the receipts imported before this one in
-                                ' dtRec and skips the total recalculation below.
-                                Exit Sub
+                                ' Leaving the loop here keeps the receipts imported before this
+                                ' one in dtRec; the totals below are recalculated for them.
+                                Exit For
                             End If
                             dtRec.ImportRow(drDBRec)
                         Catch ex As Exception

@@ -318,6 +318,7 @@ Partial Public Class frmFraRemesas
 
         REme.WriteEndDocument()
         REme.Flush()
+        REme.Close()
         Application.DoEvents()
 
         Process.Start(ArchivoXml)
@@ -474,6 +475,7 @@ Partial Public Class frmFraRemesas
             strMensaje = "El Archivo " & mregRem.Nemo & ".xml se ha creado en :" & vbCrLf & vbCrLf
             strMensaje = strMensaje & ArchivoXml
         Catch ex As Exception
+            If writer IsNot Nothing Then writer.Close()
             strMensaje = ""
             MsgBox(ex.Message)
         End Try

@@ -216,7 +216,7 @@ Partial Public Class frmFraRemesas
                 strMensaje = "Ya existe una Copia de esta Remesa." & vbCrLf & vbCrLf
                 strMensaje += "Modifique el Nombre de la Copia existente antes de Duplicar esta Remesa"
                 MsgBox(strMensaje,, "")
-                Exit Sub
+                Exit Try
             End If
 
             dtsRem.Tables("Rem").Rows.Add(drwRemD)
