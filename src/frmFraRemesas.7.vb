@@ -370,8 +370,8 @@ Partial Public Class frmFraRemesas
 
             End If
 
-            ' Every ticked box sets FiltroCondiciones, so this matches appending strFilter
-            ' whenever any remittance box is ticked.
+            ' Only the account, date and state boxes add a condition: Remesas has no Sel or Impr
+            ' column, so Seleccionados and Impresos alone leave the list unfiltered.
             If FiltroCondiciones Then strQry += strFilter
 
             'Ordenar la consulta por fecha de creación
