@@ -499,10 +499,12 @@ Partial Public Class frmFraFactura
             mFichaChange = False
 
         Catch mEx
-            ' With the number cleared, the next save of an invoice that has an id takes the
-            ' changed-number path.
-            mregFra.numero = Nothing
-            myTrans.Rollback()
+            ' The rollback undoes the whole save, so the invoice keeps the number it had, and a
+            ' new one (old number 0) drops the id of its rolled-back header and is inserted again.
+            mregFra.numero = mNumero_Old
+            If mNumero_Old = 0 Then mregFra.Fra_Id = Nothing
+            ' No transaction exists yet when opening the connection failed.
+            If Not IsNothing(myTrans) Then myTrans.Rollback()
             MsgBox(mEx.Message)
         End Try
 salir:

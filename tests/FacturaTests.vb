@@ -125,6 +125,29 @@ Public Class FacturaTests
     End Sub
 
     ''' <summary>
+    ''' Un guardado que falla (un concepto pegado de mas de 50 letras) se puede repetir, en una
+    ''' factura nueva y en una ya guardada, sin cambiar el numero.
+    ''' </summary>
+    <Fact>
+    Public Sub UnGuardarQueFallaSePuedeRepetir()
+        Sembrar()
+        Dim f = Abrir()
+        ElegirCliente(f, "000000001")
+        Dim guardar = Sub(concepto As String)
+                          Escribir(f, "Concepto", 0, concepto)
+                          Ui.Run(Sub() Pulsar(f.mnuFichaGuardar))
+                      End Sub
+        guardar("Reparacion completa de la instalacion electrica del local")
+        guardar("Reparacion de la instalacion")
+        Assert.Equal("Reparacion de la instalacion", Db.Valor("SELECT Concepto FROM Detalles"))
+
+        guardar("Revision completa de la instalacion electrica del local")
+        guardar("Revision de la instalacion")
+        Assert.Equal("Revision de la instalacion", Db.Valor("SELECT Concepto FROM Detalles"))
+        Assert.Equal(1L, CLng(Db.Valor("SELECT COUNT(*) FROM Facturas")))
+    End Sub
+
+    ''' <summary>
     ''' Los vencimientos salen de la forma de pago: la del cliente (Contado, uno en la fecha) y la
     ''' elegida en su lista (tres, a 30, 60 y 90 dias; el ultimo se queda con los centimos).
     ''' </summary>
