@@ -432,7 +432,8 @@ Partial Public Class frmFraFactura
                 myAdpRec.Fill(myDS, "Recibos")
 
                 ' The same positional overwrite, add and delete scheme as the lines applies here.
-                ' Only due-date rows with an amount above zero count.
+                ' Only due-date rows with an amount above zero count. With the box unchecked no
+                ' receipt is added or deleted: the stored ones are only renumbered.
                 wRows = dgvVtos.RowCount
                 wRowsR = myDS.Tables("Recibos").Rows.Count
                 j = 0
@@ -461,7 +462,7 @@ Partial Public Class frmFraFactura
                             myDR = Nothing
                             j = j + 1
                         End If
-                    Else
+                    ElseIf chkVtos.Checked = True Then
                         If dgvVtos.Item("ImpVto", i).Value > 0 Then
                             myDR = myDS.Tables("Recibos").NewRow
                             myDR("Numero") = ValString("FRA " & Format(mregFra.numero, "0000"), 0, Nothing)
@@ -488,7 +489,11 @@ Partial Public Class frmFraFactura
 
                 If j < wRowsR Then
                     For i = j + 1 To wRowsR
-                        myDS.Tables("Recibos").Rows(i - 1).Delete()
+                        If chkVtos.Checked = True Then
+                            myDS.Tables("Recibos").Rows(i - 1).Delete()
+                        Else
+                            myDS.Tables("Recibos").Rows(i - 1)("Numero") = ValString("FRA " & Format(mregFra.numero, "0000"), 0, Nothing)
+                        End If
                     Next
                 End If
                 myAdpRec.Update(myDS, "Recibos")

@@ -148,6 +148,39 @@ Public Class FacturaTests
     End Sub
 
     ''' <summary>
+    ''' Sin Calcular Vencimientos, un numero nuevo solo renumera los recibos guardados: no se
+    ''' borran ni se añaden aunque la forma de pago elegida antes en la rejilla tenga otros plazos.
+    ''' </summary>
+    <Fact>
+    Public Sub SinCalcularVencimientosElNumeroNuevoSoloRenumeraLosRecibos()
+        Sembrar()
+        Dim f = Abrir()
+        Ui.Run(Sub() f.txtFechaFra.Text = "15/03/" & AñoEjer)
+        Dim recibos = Function() Db.Tabla("SELECT Numero, Cl_Id, Fra_Id, Importe, Vto FROM Recibos ORDER BY Rec_Id").Rows.Cast(Of DataRow)().Select(Function(r) String.Join(" ", r.ItemArray)).ToArray()
+        Dim renumerar = Sub(cliente As String, fp As String, numero As String)
+                            ElegirCliente(f, cliente)
+                            ElegirProducto(f, 0, 2)
+                            Ui.Run(Sub() Pulsar(f.mnuFichaGuardar))
+                            Dim antes = recibos()
+                            Dim viejo = Ui.Run(Function() f.txtNumFra.Text)
+                            Listados.ElegirEnListado("Nombre", fp)
+                            Ui.Run(Sub()
+                                       f.TabControl1.SelectedIndex = 1
+                                       f.chkVtos.Checked = True
+                                       f.btnListFP.PerformClick()
+                                       f.chkVtos.Checked = False
+                                       f.txtNumFra.Text = numero
+                                       Pulsar(f.mnuFichaGuardar)
+                                   End Sub)
+                            Assert.Equal(antes.Select(Function(r) r.Replace("FRA " & viejo, "FRA 000" & numero)), recibos())
+                        End Sub
+        ' 30-60-90 (tres recibos) y en la rejilla Contado; Contado y en la rejilla tres plazos
+        renumerar("000000001", "Contado", "5")
+        Ui.Run(Sub() Pulsar(f.mnuFichaNuevo))
+        renumerar("000000002", "30-60-90", "7")
+    End Sub
+
+    ''' <summary>
     ''' Los vencimientos salen de la forma de pago: la del cliente (Contado, uno en la fecha) y la
     ''' elegida en su lista (tres, a 30, 60 y 90 dias; el ultimo se queda con los centimos).
     ''' </summary>
