@@ -206,7 +206,8 @@ Partial Public Class frmFraFactura
         mFichaChange = True
         If e.KeyChar = Convert.ToChar(8) Then
         ElseIf e.KeyChar = Convert.ToChar(13) Then
-            num = Convert.ToDouble(txt.Text)
+            ' Read as Recalcular reads it, so an empty or unreadable value counts as 0.
+            num = ValCDbl(txt.Text)
             num = FormatNum(num, 2, True)
             txt.Text = Format(num, "#,##0.00")
             ' Totals are recalculated only on Enter. LostFocus reformats the value but does not

@@ -69,6 +69,11 @@ Public Class FacturaTests
         Return Ui.Run(Function() f.lblBaseImponible.Text & " " & f.lblIva.Text & " " & f.lblImpRet.Text & " " & f.lblTotalFra.Text)
     End Function
 
+    ''' <summary>Intro en una caja, como la tecla del usuario.</summary>
+    Private Sub Intro(ByVal caja As Control)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(caja, {New KeyPressEventArgs(ChrW(13))})
+    End Sub
+
     <Fact>
     Public Sub HacerYGuardarUnaFactura()
         Sembrar()
@@ -122,6 +127,26 @@ Public Class FacturaTests
         ElegirProducto(f, 0, 2)
         Assert.Equal("1 0", Ui.Run(Function() f.dgvDetalles("Iva_Id", 0).Value & " " & f.dgvDetalles("Iva", 0).Value))
         Assert.Equal("10,00 0,00 0,00 10,00", Totales(f))
+    End Sub
+
+    ''' <summary>La retencion se aplica con Intro; vaciada, Intro la deja en 0.</summary>
+    <Fact>
+    Public Sub LaRetencionVaciaConIntroEsCero()
+        Sembrar()
+        Dim f = Abrir()
+        ElegirCliente(f, "000000001")
+        ElegirProducto(f, 0, 2)
+        Ui.Run(Sub()
+                   f.txtRet.Text = "15"
+                   Intro(f.txtRet)
+               End Sub)
+        Assert.Equal("10,00 2,10 1,50 10,60", Totales(f))
+        Ui.Run(Sub()
+                   f.txtRet.Text = ""
+                   Intro(f.txtRet)
+               End Sub)
+        Assert.Equal("10,00 2,10 0,00 12,10", Totales(f))
+        Assert.Equal("0,00", Ui.Run(Function() f.txtRet.Text))
     End Sub
 
     ''' <summary>
