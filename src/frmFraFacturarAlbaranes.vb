@@ -457,13 +457,16 @@ Public Class frmFraFacturarAlbaranes
                 If Not chkAgruparClientes.Checked Then
                     NumFactura = NumFactura + 1
                 Else
-                    ' With grouping on, the invoice number advances only when the next row in the
-                    ' table belongs to another client. For example, rows for clients A, A, B
+                    ' With grouping on, the invoice number advances only when the next marked row
+                    ' in the table belongs to another client. For example, rows for clients A, A, B
                     ' starting at 100 give 100, 100, 101. This relies on btnMostrar having ordered
                     ' the rows by Cl_Id.
                     Dim InRow As Integer = dsBase.Tables("Albaranes").Rows.IndexOf(row)
+                    ' Rows not marked Sel are not invoiced, so they are passed over.
+                    Do While dsBase.Tables("Albaranes").Rows.Count > InRow + 1 AndAlso dsBase.Tables("Albaranes").Rows(InRow + 1).Item("Sel") <> True
+                        InRow = InRow + 1
+                    Loop
                     If dsBase.Tables("Albaranes").Rows.Count > InRow + 1 Then
-                        ' The next row is compared whether or not it is marked Sel.
                         If row.Item("Cl_Id") <> dsBase.Tables("Albaranes").Rows(InRow + 1).Item("Cl_Id") Then
                             NumFactura = NumFactura + 1
                         End If

@@ -190,28 +190,30 @@ Public Class AlbaranTests
         Assert.Equal(60.0, Db.Valor("SELECT Base FROM Albaranes WHERE Numero = 1"))
     End Sub
 
+    ''' <summary>El albaran 4 del cliente 1 no se marca: el 3, del cliente 2, va igualmente a otra factura.</summary>
     <Fact>
     Public Sub FacturarAlbaranesHaceUnaFacturaPorClienteConSusLineasYRecibos()
         Arrancar()
         Nota(1, 1, 30, 9)
         Nota(2, 1, 20)
         Nota(3, 2, 100)
+        Nota(4, 1, 5)
         Dim f = Ui.Run(Function()
                            Global.MDIFra.My.MyProject.Forms.MDIFra.mnuFactFacturarAlbaranes.PerformClick()
                            Return Global.MDIFra.My.MyProject.Forms.frmFraFacturarAlbaranes
                        End Function)
         Ui.Run(Sub() f.btnMostrar.PerformClick())
-        Assert.Equal(3, Ui.Run(Function() f.dgvAlbaranes.Rows.Count))
+        Assert.Equal(4, Ui.Run(Function() f.dgvAlbaranes.Rows.Count))
         Ui.Run(Sub()
                    For Each r As DataGridViewRow In f.dgvAlbaranes.Rows
-                       r.Cells("Sel").Value = True
+                       r.Cells("Sel").Value = CInt(r.Cells("Numero").Value) <> 4
                    Next
                    f.dgvAlbaranes.EndEdit()
                    f.btnFacturarAlbaranes.PerformClick()
                End Sub)
 
         Assert.Equal(2, Ui.Run(Function() f.dgvFacturas.Rows.Count))
-        Assert.Equal("1|1|2", String.Join("|", Db.Tabla("SELECT FraNum FROM Albaranes ORDER BY Numero").Rows.Cast(Of DataRow)().Select(Function(r) r(0))))
+        Assert.Equal("1|1|2|0", String.Join("|", Db.Tabla("SELECT FraNum FROM Albaranes ORDER BY Numero").Rows.Cast(Of DataRow)().Select(Function(r) r(0))))
         Dim fras = Db.Tabla("SELECT * FROM Facturas ORDER BY Numero").Rows
         Assert.Equal(New Object() {1, 59.0, 12.39, 71.39, 0.0, 0.0}, {fras(0)("Cl_Id"), fras(0)("Base"), fras(0)("CuotaIVA"), fras(0)("Importe"), fras(0)("Ret"), fras(0)("ImpRet")})
         Assert.Equal(New Object() {2, 100.0, 26.2, 126.2}, {fras(1)("Cl_Id"), fras(1)("Base"), fras(1)("CuotaIVA"), fras(1)("Importe")})
