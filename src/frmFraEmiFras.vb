@@ -964,7 +964,9 @@ Public Class frmFraEmiFras
             Next
             '-------------------------------------------------------------------------------------------------
         Catch ex As Exception
-
+            ' The caller shows the error and stops, so no file is written from the data of the
+            ' invoice read before.
+            Throw
         End Try
         '------------------------------------------------------------------
         Try

@@ -126,6 +126,20 @@ Public Class FacturaeTests
         Assert.Equal("30.25", v("//InvoiceTotals/InvoiceTotal"))
     End Sub
 
+    ''' <summary>
+    ''' Una factura que no se puede leer (su cliente no tiene BIC ni IBAN) se avisa y no deja un
+    ''' XML hecho con los datos de la factura anterior.
+    ''' </summary>
+    <Fact>
+    Public Sub UnaFacturaQueNoSePuedeLeerNoSeEscribe()
+        Informes.Preparar()
+        Db.Exec("UPDATE Clientes SET BIC = NULL, IBAN = NULL WHERE Cl_Id = 2")
+        EmitirFacturas(Nothing, Nothing, 0, 1)
+        Assert.Equal(2, Ui.Mensajes.Count)
+        Assert.True(IO.File.Exists(Archivo("FX0001.xml")))
+        Assert.False(IO.File.Exists(Archivo("FX0002.xml")))
+    End Sub
+
     <Fact>
     Public Sub UnaContraseñaMalaSeRechazaYNoQuedaCertificado()
         Informes.Preparar()
