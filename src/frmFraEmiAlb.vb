@@ -450,6 +450,7 @@ Public Class frmFraEmiAlb
             daAlbaranes.Fill(dsBase, "Albaranes")
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
         Me.Cursor = Cursors.Default
         If myConn.State = ConnectionState.Open Then

@@ -215,9 +215,9 @@ Public Class frmFraEmiFras
     Private Sub txtNumFraIni_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtNumFraIni.KeyPress
         Dim strKey As String = "1234567890"
 
-        ' Any key outside the ten digits is dropped. Pasted text is not filtered here, and Val in
-        ' btnMostrar_Click reads only leading digits and gives 0 for an empty box.
-        If strKey.IndexOf(e.KeyChar) = -1 Then
+        ' Any key outside the ten digits and Backspace is dropped. Pasted text is not filtered
+        ' here, and Val in btnMostrar_Click reads only leading digits and gives 0 for an empty box.
+        If strKey.IndexOf(e.KeyChar) = -1 AndAlso e.KeyChar <> Convert.ToChar(Keys.Back) Then
 
             e.Handled = True
 
@@ -240,7 +240,7 @@ Public Class frmFraEmiFras
     Private Sub txtNumFraFin_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtNumFraFin.KeyPress
         Dim strKey As String = "1234567890"
 
-        If strKey.IndexOf(e.KeyChar) = -1 Then
+        If strKey.IndexOf(e.KeyChar) = -1 AndAlso e.KeyChar <> Convert.ToChar(Keys.Back) Then
 
             e.Handled = True
 

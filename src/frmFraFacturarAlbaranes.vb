@@ -570,6 +570,7 @@ Public Class frmFraFacturarAlbaranes
             daAlbaranes.SelectCommand.CommandText = strQry
             daAlbaranes.Fill(dsBase, "Albaranes")
         Catch ex1 As Exception
+            MsgBox(ex1.Message)
         End Try
 
         Me.Cursor = Cursors.Default

@@ -275,9 +275,9 @@ Public Class frmFraInformes
         End If
     End Sub
     Private Sub txtNumFraIni_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNumFraIni.KeyPress
-        ' Only digits get through. The text is sent as @NumFraIni.
+        ' Only digits and Backspace get through. The text is sent as @NumFraIni.
         Dim Validos As String = "1234567890"
-        If Validos.IndexOf(e.KeyChar) = -1 Then
+        If Validos.IndexOf(e.KeyChar) = -1 AndAlso e.KeyChar <> Convert.ToChar(Keys.Back) Then
             e.Handled = True
         End If
     End Sub
@@ -294,9 +294,9 @@ Public Class frmFraInformes
         End If
     End Sub
     Private Sub txtNumFraFin_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNumFraFin.KeyPress
-        ' Only digits get through. The text is sent as @NumFraFin.
+        ' Only digits and Backspace get through. The text is sent as @NumFraFin.
         Dim Validos As String = "1234567890"
-        If Validos.IndexOf(e.KeyChar) = -1 Then
+        If Validos.IndexOf(e.KeyChar) = -1 AndAlso e.KeyChar <> Convert.ToChar(Keys.Back) Then
             e.Handled = True
         End If
     End Sub
