@@ -69,6 +69,11 @@ Public Class FacturaTests
         Return Ui.Run(Function() f.lblBaseImponible.Text & " " & f.lblIva.Text & " " & f.lblImpRet.Text & " " & f.lblTotalFra.Text)
     End Function
 
+    ''' <summary>Intro en una caja, como la tecla del usuario.</summary>
+    Private Sub Intro(ByVal caja As Control)
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(caja, {New KeyPressEventArgs(ChrW(13))})
+    End Sub
+
     <Fact>
     Public Sub HacerYGuardarUnaFactura()
         Sembrar()
@@ -122,6 +127,82 @@ Public Class FacturaTests
         ElegirProducto(f, 0, 2)
         Assert.Equal("1 0", Ui.Run(Function() f.dgvDetalles("Iva_Id", 0).Value & " " & f.dgvDetalles("Iva", 0).Value))
         Assert.Equal("10,00 0,00 0,00 10,00", Totales(f))
+    End Sub
+
+    ''' <summary>La retencion se aplica con Intro; vaciada, Intro la deja en 0.</summary>
+    <Fact>
+    Public Sub LaRetencionVaciaConIntroEsCero()
+        Sembrar()
+        Dim f = Abrir()
+        ElegirCliente(f, "000000001")
+        ElegirProducto(f, 0, 2)
+        Ui.Run(Sub()
+                   f.txtRet.Text = "15"
+                   Intro(f.txtRet)
+               End Sub)
+        Assert.Equal("10,00 2,10 1,50 10,60", Totales(f))
+        Ui.Run(Sub()
+                   f.txtRet.Text = ""
+                   Intro(f.txtRet)
+               End Sub)
+        Assert.Equal("10,00 2,10 0,00 12,10", Totales(f))
+        Assert.Equal("0,00", Ui.Run(Function() f.txtRet.Text))
+    End Sub
+
+    ''' <summary>
+    ''' Un guardado que falla (un concepto pegado de mas de 50 letras) se puede repetir, en una
+    ''' factura nueva y en una ya guardada, sin cambiar el numero.
+    ''' </summary>
+    <Fact>
+    Public Sub UnGuardarQueFallaSePuedeRepetir()
+        Sembrar()
+        Dim f = Abrir()
+        ElegirCliente(f, "000000001")
+        Dim guardar = Sub(concepto As String)
+                          Escribir(f, "Concepto", 0, concepto)
+                          Ui.Run(Sub() Pulsar(f.mnuFichaGuardar))
+                      End Sub
+        guardar("Reparacion completa de la instalacion electrica del local")
+        guardar("Reparacion de la instalacion")
+        Assert.Equal("Reparacion de la instalacion", Db.Valor("SELECT Concepto FROM Detalles"))
+
+        guardar("Revision completa de la instalacion electrica del local")
+        guardar("Revision de la instalacion")
+        Assert.Equal("Revision de la instalacion", Db.Valor("SELECT Concepto FROM Detalles"))
+        Assert.Equal(1L, CLng(Db.Valor("SELECT COUNT(*) FROM Facturas")))
+    End Sub
+
+    ''' <summary>
+    ''' Sin Calcular Vencimientos, un numero nuevo solo renumera los recibos guardados: no se
+    ''' borran ni se añaden aunque la forma de pago elegida antes en la rejilla tenga otros plazos.
+    ''' </summary>
+    <Fact>
+    Public Sub SinCalcularVencimientosElNumeroNuevoSoloRenumeraLosRecibos()
+        Sembrar()
+        Dim f = Abrir()
+        Ui.Run(Sub() f.txtFechaFra.Text = "15/03/" & AñoEjer)
+        Dim recibos = Function() Db.Tabla("SELECT Numero, Cl_Id, Fra_Id, Importe, Vto FROM Recibos ORDER BY Rec_Id").Rows.Cast(Of DataRow)().Select(Function(r) String.Join(" ", r.ItemArray)).ToArray()
+        Dim renumerar = Sub(cliente As String, fp As String, numero As String)
+                            ElegirCliente(f, cliente)
+                            ElegirProducto(f, 0, 2)
+                            Ui.Run(Sub() Pulsar(f.mnuFichaGuardar))
+                            Dim antes = recibos()
+                            Dim viejo = Ui.Run(Function() f.txtNumFra.Text)
+                            Listados.ElegirEnListado("Nombre", fp)
+                            Ui.Run(Sub()
+                                       f.TabControl1.SelectedIndex = 1
+                                       f.chkVtos.Checked = True
+                                       f.btnListFP.PerformClick()
+                                       f.chkVtos.Checked = False
+                                       f.txtNumFra.Text = numero
+                                       Pulsar(f.mnuFichaGuardar)
+                                   End Sub)
+                            Assert.Equal(antes.Select(Function(r) r.Replace("FRA " & viejo, "FRA 000" & numero)), recibos())
+                        End Sub
+        ' 30-60-90 (tres recibos) y en la rejilla Contado; Contado y en la rejilla tres plazos
+        renumerar("000000001", "Contado", "5")
+        Ui.Run(Sub() Pulsar(f.mnuFichaNuevo))
+        renumerar("000000002", "30-60-90", "7")
     End Sub
 
     ''' <summary>
