@@ -50,9 +50,11 @@ Public Class frmFraFichaClientes
     Private Sub frmFraFichaClientes_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If mFichaChange Then
-            ' A save that fails validation shows its message and the close still goes on.
+            ' A save that fails validation shows its message and keeps the form open.
             If MsgBox("¿Desea Guardar los cambios?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Call GuardarDatos()
+                e.Cancel = mFichaChange
+                If e.Cancel Then Exit Sub
             End If
         End If
         Me.Dispose()
@@ -252,9 +254,9 @@ Public Class frmFraFichaClientes
 
     Private Sub ToolStrip1_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked
 
-        ' Guardar asks on its own and Eliminar discards the edit. Either answer clears the flags,
-        ' so answering No drops the edits.
-        If mFichaChange And (e.ClickedItem.Text <> "Eliminar" And e.ClickedItem.Text <> "Guardar") Then
+        ' Guardar asks on its own, Salir asks on closing and Eliminar discards the edit. Either
+        ' answer clears the flags, so answering No drops the edits.
+        If mFichaChange And (e.ClickedItem.Text <> "Eliminar" And e.ClickedItem.Text <> "Guardar" And e.ClickedItem.Text <> "Salir") Then
             If MsgBox("¿Desea Guardar los cambios?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Call GuardarDatos()
             End If
@@ -358,6 +360,7 @@ Public Class frmFraFichaClientes
             End If
             mFichaChange = False
             mFichaNew = False
+            mAntReg = -1
             mAntTab = 0
             dgvList.Focus()
         End If
@@ -725,8 +728,10 @@ Public Class frmFraFichaClientes
                 ' The refill merges by key, so the new client is added to the list.
                 daFicha.Fill(dsBase, "CoClientes")
 
-                ' With no sort or filter, a row added by the refill shows last in the grid.
-                If dgvList.RowCount > 0 Then dgvList.CurrentCell = dgvList.Item("Cuenta", dgvList.RowCount - 1)
+                ' The new client's row, found by its code wherever the sort puts it, is made current.
+                For Each fila As DataGridViewRow In dgvList.Rows
+                    If fila.Cells("Codigo").Value = regCli.Codigo Then dgvList.CurrentCell = fila.Cells("Cuenta")
+                Next
 
             Else
                 ' The row is fetched again so Update sees it as modified and writes an UPDATE for
@@ -771,9 +776,7 @@ Public Class frmFraFichaClientes
                     .Item("RIva_Id") = regCli.RIva_Id
                     .Item("CoIng_Id") = regCli.CoIng_Id
                     .Item("ImpAlbValor") = regCli.ImpAlbValor
-                    .Item("dtCom") = 0
-                    .Item("NCopAlb") = 0
-                    .Item("NCopFra") = 0
+                    ' dtCom, NCopAlb and NCopFra have no field here and keep their stored values.
                 End With
 
                 daCli.Update(dsBase, "Clientes")
@@ -786,11 +789,13 @@ Public Class frmFraFichaClientes
             mFichaChange = False
             mFichaNew = False
         Catch ex As Exception
+            ' A row that failed to save is dropped, or the next Update would send it again.
+            dsBase.Tables("Clientes").RejectChanges()
             MsgBox(ex.Message)
         End Try
 
-        ' After an insert this loads the new last row. After an update mAntReg already matches, so
-        ' the typed values stay.
+        ' After an insert this loads the new client's row. After an update mAntReg already
+        ' matches, so the typed values stay.
         MostrarDatos()
 
         Me.Cursor = Cursors.Default
@@ -928,6 +933,7 @@ Public Class frmFraFichaClientes
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
+            If myConn.State = ConnectionState.Open Then myConn.Close()
             Me.Cursor = Cursors.Default
             MsgBox(ex.Message)
         End Try

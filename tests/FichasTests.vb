@@ -33,7 +33,8 @@ Public Class FichasTests
                                  Catch ex As Exception
                                      fallo = ex
                                  Finally
-                                     If Not f.IsDisposed AndAlso f.Visible Then f.Close()
+                                     ' Sin guardar: un guardado que no pasa dejaria la ventana abierta
+                                     If Not f.IsDisposed AndAlso f.Visible Then Ui.Respuestas.Enqueue(DialogResult.No) : f.Close()
                                  End Try
                              End Sub)
         Ui.Run(abrir)
@@ -95,6 +96,35 @@ Public Class FichasTests
     End Sub
 
     <Fact>
+    Public Sub ClientesMuestraElClienteGuardadoYNoTocaLoQueLaFichaNoEdita()
+        Db.Arrancar()
+        DesdeMenu(Of frmFraFichaClientes)(Function(m) m.mnuFichasClientes,
+            Sub(f)
+                Pulsar(f, "Nuevo")
+                Escribir(f.txtCodigo, "CLI000002") : Escribir(f.txtNIF, "2J") : Escribir(f.txtNombre, "Zoe")
+                Pulsar(f, "Guardar")
+                Db.Exec("UPDATE Clientes SET dtCom = 5, NCopAlb = 2, NCopFra = 3")
+                ' Ordenada por nombre, la lista no tiene al cliente nuevo al final
+                f.dgvList.Sort(f.dgvList.Columns("Cuenta"), ComponentModel.ListSortDirection.Ascending)
+                Pulsar(f, "Nuevo")
+                Escribir(f.txtCodigo, "CLI000001") : Escribir(f.txtNIF, "1H") : Escribir(f.txtNombre, "Ana")
+                Pulsar(f, "Guardar")
+                Assert.Equal("Ana", f.txtNombre.Text)
+                Pulsar(f, "Siguiente")
+                Escribir(f.txtTelefono, "941000000")
+                Pulsar(f, "Guardar")
+                ' Lo escrito y descartado al volver al listado no sigue en la ficha
+                Escribir(f.txtNombre, "Zoa")
+                Ui.Respuestas.Enqueue(DialogResult.No)
+                f.TabControl1.SelectedIndex = 0
+                f.TabControl1.SelectedIndex = 1
+                Assert.Equal("Zoe", f.txtNombre.Text)
+                Pulsar(f, "Salir")
+            End Sub)
+        Assert.Equal("941000000|5|2|3", CStr(Db.Valor("SELECT CONCAT(Telefono1, '|', dtCom, '|', NCopAlb, '|', NCopFra) FROM Clientes WHERE Codigo = 'CLI000002'")))
+    End Sub
+
+    <Fact>
     Public Sub ClientesNoGuardaOtroClienteConElMismoCodigo()
         Db.Arrancar()
         Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Nombre, NIF, FP_Id, RIva_Id, CoIng_Id) VALUES ('CLI000001', 'Ana Ruiz', 'Ana', '1H', 1, 1, 1)")
@@ -103,6 +133,8 @@ Public Class FichasTests
                 Pulsar(f, "Nuevo")
                 Escribir(f.txtCodigo, "CLI000001") : Escribir(f.txtNIF, "2J") : Escribir(f.txtNombre, "Luis")
                 Pulsar(f, "Guardar")
+                ' Sale sin guardar: guardar otra vez no cerraria la ficha
+                Ui.Respuestas.Enqueue(DialogResult.No)
                 Pulsar(f, "Salir")
             End Sub)
         Assert.Contains("No se pueden Grabar los datos." & vbCrLf & vbCrLf & "Ya existe un Cliente con ese Codigo.", Ui.Mensajes)
