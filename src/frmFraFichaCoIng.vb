@@ -33,6 +33,9 @@ Public Class frmFraFichaCoIng
         If mFichaChange Then
             If MsgBox("¿Desea Guardar los cambios?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 GuardarDatos()
+                ' A save that did not go through keeps the change flag: the window stays open.
+                e.Cancel = mFichaChange
+                If e.Cancel Then Exit Sub
             End If
         End If
         Me.Dispose()
@@ -122,9 +125,10 @@ Public Class frmFraFichaCoIng
     Private Sub ToolStrip1_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked
         Dim mRow As Integer
 
-        ' Eliminar and Guardar handle saving themselves. Every other button asks first. The flags
-        ' are cleared even when the answer is No, so that edit is dropped.
-        If mFichaChange And Not (e.ClickedItem.Text = "Eliminar") And Not (e.ClickedItem.Text = "Guardar") Then
+        ' Eliminar and Guardar handle saving themselves, and Salir asks on closing. Every other
+        ' button asks first. The flags are cleared even when the answer is No, so that edit is
+        ' dropped.
+        If mFichaChange And Not (e.ClickedItem.Text = "Eliminar") And Not (e.ClickedItem.Text = "Guardar") And Not (e.ClickedItem.Text = "Salir") Then
             If MsgBox("¿Desea Guardar los cambios?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 GuardarDatos()
             End If
@@ -212,7 +216,7 @@ Public Class frmFraFichaCoIng
             End If
         Else
             ' Returning to the list offers to save. The flags are reset either way, so answering
-            ' No discards the edit.
+            ' No discards the edit, and the next visit to the detail tab reloads the account.
             If mFichaChange Then
                 If MsgBox("¿Desea Guardar los cambios?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     GuardarDatos()
@@ -220,6 +224,7 @@ Public Class frmFraFichaCoIng
             End If
             mFichaChange = False
             mFichaNew = False
+            mAntReg = -1
             dgvList.Focus()
         End If
     End Sub
@@ -368,17 +373,20 @@ Public Class frmFraFichaCoIng
             ' first, or the refill would add the account a second time.
             If mFichaNew Then dsBase.Tables("CoIngresos").Rows.Clear()
             daFicha.Fill(dsBase, "CoIngresos")
-            ' The new row is taken to be the last one in the view order.
+            ' The new row is the last one the refill reads; its grid row is made current, whatever
+            ' the sort.
             If mFichaNew Then
-                If dgvList.RowCount > 0 Then
-                    dgvList.CurrentCell = dgvList("Nombre", dgvList.RowCount - 1)
-                End If
+                For Each fila As DataGridViewRow In dgvList.Rows
+                    If fila.Cells("CoIng_Id").Value = dsBase.Tables("CoIngresos").Rows(dsBase.Tables("CoIngresos").Rows.Count - 1)("CoIng_Id") Then dgvList.CurrentCell = fila.Cells("Nombre")
+                Next
             End If
 
             mFichaChange = False
             mFichaNew = False
 
         Catch ex As Exception
+            ' The row that failed to save is dropped, or the next Update would send it again.
+            dsBase.Tables("CoIngresos").RejectChanges()
             MsgBox(ex.Message)
         End Try
 
@@ -426,15 +434,16 @@ Public Class frmFraFichaCoIng
             mFichaChange = False
             mFichaNew = False
 
-            ' After the refill, the current cell sits on a neighbouring row. Selecting it keeps
-            ' the highlight visible.
-            dgvList.Rows(dgvList.CurrentCell.RowIndex).Selected = True
+            ' After the refill, the current cell sits on a neighbouring row, if one is left.
+            ' Selecting it keeps the highlight visible.
+            If Not IsNothing(dgvList.CurrentCell) Then dgvList.Rows(dgvList.CurrentCell.RowIndex).Selected = True
             MostrarDatos()
 
         Catch ex As Exception
             MsgBox(ex.Message)
-            ' The rows are reloaded from the database so the grid matches it after a failed
-            ' delete.
+            ' The failed delete is undone and the rows are reloaded from the database so the grid
+            ' matches it.
+            dsBase.Tables("CoIngresos").RejectChanges()
             daFicha.Fill(dsBase, "CoIngresos")
             MostrarDatos()
         End Try

@@ -178,6 +178,30 @@ Public Class FichasTests
     End Sub
 
     <Fact>
+    Public Sub CuentasDeIngresosMuestraLoGuardadoYNoReenviaLoQueNoSeGuardo()
+        Db.Arrancar()
+        Db.Exec("ALTER TABLE CoIngresos ADD CONSTRAINT NombreCorto CHECK (CHAR_LENGTH(Nombre) <= 20)")
+        DesdeMenu(Of frmFraFichaCoIng)(Function(m) m.mnuFichasCoIngresos,
+            Sub(f)
+                ' Un Nuevo dejado al volver al listado no queda como nombre de la cuenta
+                Pulsar(f, "Nuevo")
+                f.TabControl1.SelectedIndex = 0
+                f.TabControl1.SelectedIndex = 1
+                Assert.Equal("Venta de Mercaderias", f.txtNombre.Text)
+                ' Ordenada por nombre, la cuenta nueva no va al final; la base rechaza el nombre largo
+                f.dgvList.Sort(f.dgvList.Columns("Nombre"), ComponentModel.ListSortDirection.Ascending)
+                Pulsar(f, "Nuevo")
+                Escribir(f.txtNombre, "Servicios de taller 2")
+                Pulsar(f, "Guardar")
+                Escribir(f.txtNombre, "Servicios")
+                Pulsar(f, "Guardar")
+                Assert.Equal("Servicios", f.txtFicha.Text)
+                Pulsar(f, "Salir")
+            End Sub)
+        Assert.Equal("Venta de Mercaderias,Servicios", CStr(Db.Valor("SELECT GROUP_CONCAT(Nombre ORDER BY CoIng_Id) FROM CoIngresos")))
+    End Sub
+
+    <Fact>
     Public Sub ProductosCreaUnProductoConSuFamiliaYSuIva()
         Db.Arrancar()
         Db.Exec("INSERT INTO Familias (Nombre, Bloq) VALUES ('Bebidas', 0)")
