@@ -17,12 +17,14 @@ Public Class frmFraFichaEmpresa
 
     ''' <summary>
     ''' Asks to save pending company edits before closing; unsaved bank edits are not covered by
-    ''' this prompt.
+    ''' this prompt. A save stopped by a missing field or a wrong year keeps the form open.
     ''' </summary>
     Private Sub frmFraFichaEmpresa_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If mFichaChange = True Then
             If MsgBox("¿Desea Guardar los cambios?", vbYesNo, "") = vbYes Then
                 GuardarDatos()
+                e.Cancel = mFichaChange
+                If e.Cancel Then Exit Sub
             End If
         End If
         Me.Dispose()
@@ -195,9 +197,9 @@ Public Class frmFraFichaEmpresa
 
     Private Sub ToolStrip1_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked
         '---------------------------------------------------------------------------------
-        '   Verificar si ha habido cambios
+        '   Verificar si ha habido cambios (Salir lo pregunta al cerrar)
         '---------------------------------------------------------------------------------
-        If mFichaChange = True And e.ClickedItem.Text <> "Eliminar" And e.ClickedItem.Text <> "Guardar" Then
+        If mFichaChange = True And e.ClickedItem.Text <> "Eliminar" And e.ClickedItem.Text <> "Guardar" And e.ClickedItem.Text <> "Salir" Then
             If MsgBox("¿Desea Guardar los cambios?", vbYesNo, "") = vbYes Then
                 GuardarDatos()
             End If
@@ -504,6 +506,8 @@ Public Class frmFraFichaEmpresa
                         End If
                     End If
                 Catch ex As Exception
+                    ' The failed delete is undone, or the next Update would send it again.
+                    dsBase.Tables("CtaBanco").RejectChanges()
                     MsgBox(ex.Message)
                 End Try
 
@@ -546,6 +550,8 @@ Public Class frmFraFichaEmpresa
                 myRegistro = Nothing
             End If
         Catch ex As Exception
+            ' The row that failed to save is dropped, or the next Update would send it again.
+            dsBase.Tables("CtaBanco").RejectChanges()
             MsgBox(ex.Message)
         End Try
 
@@ -611,7 +617,7 @@ Public Class frmFraFichaEmpresa
 
     Private Sub txtRet_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRet.KeyPress
         Dim ctl As TextBox
-        Dim numAux1 As String = "1234567890.,"
+        Dim numAux1 As String = "1234567890.,-" & Convert.ToChar(Keys.Back)
         Dim espacio As Integer
         ctl = sender
         mFichaChange = True
@@ -631,7 +637,7 @@ Public Class frmFraFichaEmpresa
 
         Else
 
-            '   Si el caracter pulsado no es un número (o '.' o ',') entonces
+            '   Si el caracter pulsado no es un número (o '.', ',', '-' o <-) entonces
             '   se descarta el caracter pulsado.
             '--------------------------------------------------------------------
             If numAux1.Contains(e.KeyChar) = False Then

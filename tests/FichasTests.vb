@@ -52,12 +52,16 @@ Public Class FichasTests
     <Fact>
     Public Sub EmpresaGuardaSusDatosYSusCuentasDeBanco()
         Db.Arrancar()
+        Db.Exec("ALTER TABLE CtaBanco ADD CONSTRAINT BancoCorto CHECK (CHAR_LENGTH(Banco) <= 15)")
         DesdeMenu(Of frmFraFichaEmpresa)(Function(m) m.mnuFichaEmpresas,
             Sub(f)
                 Escribir(f.txtNombre, "Talleres Rioja")
                 Pulsar(f, "Guardar")
                 Ui.Pulsar(f.ToolStrip2, "Nuevo")
-                f.txtBanco.Text = "Banco Uno" : f.txtBIC.Text = "BANCESMMXXX" : f.txtIBAN.Text = "ES7620770024003102575766" : f.txtSufijoRecibos.Text = "000"
+                f.txtBanco.Text = "Banco de La Rioja" : f.txtBIC.Text = "BANCESMMXXX" : f.txtIBAN.Text = "ES7620770024003102575766" : f.txtSufijoRecibos.Text = "000"
+                ' La base rechaza el nombre largo: la cuenta que no se guardo no se envia otra vez
+                Ui.Pulsar(f.ToolStrip2, "Guardar")
+                f.txtBanco.Text = "Banco Uno"
                 Ui.Pulsar(f.ToolStrip2, "Guardar")
                 ' La cuenta nueva ya guardada se corrige en su fila: no se anade otra
                 f.dgvCtaBanco.CurrentCell = f.dgvCtaBanco("Banco", 0)
@@ -65,9 +69,15 @@ Public Class FichasTests
                 Ui.Pulsar(f.ToolStrip2, "Guardar")
                 Assert.Equal("Banco Uno Rioja", CStr(Db.Valor("SELECT GROUP_CONCAT(Banco) FROM CtaBanco")))
                 Ui.Pulsar(f.ToolStrip2, "Eliminar")
+                ' Sin NIF no se guarda al salir, y la ficha sigue abierta con lo escrito
+                Escribir(f.txtNIF, "")
+                Pulsar(f, "Salir")
+                Assert.False(f.IsDisposed)
+                Escribir(f.txtNIF, "B26000001")
                 Pulsar(f, "Salir")
             End Sub)
-        Assert.Equal("Talleres Rioja Ap1 Ap2", CStr(Db.Valor("SELECT Cuenta FROM Empresa")))
+        Assert.Contains("Debe introducir el NIF", Ui.Mensajes)
+        Assert.Equal("Talleres Rioja Ap1 Ap2|B26000001", CStr(Db.Valor("SELECT CONCAT(Cuenta, '|', NIF) FROM Empresa")))
         Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM CtaBanco")))
     End Sub
 
