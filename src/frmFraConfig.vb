@@ -114,6 +114,7 @@ Public Class frmFraConfig
         ' ************************************* 
         ' * Asignamos el ConnectionString a la conexion 
         ' ************************************* 
+        If Not IsNothing(myConn) Then myConn.Close()
         myConn = Nothing
         myConn = New MySqlConnection
         myConn.ConnectionString = strCon.ConnectionString
