@@ -33,7 +33,8 @@ Public Class FichasTests
                                  Catch ex As Exception
                                      fallo = ex
                                  Finally
-                                     If Not f.IsDisposed AndAlso f.Visible Then f.Close()
+                                     ' Sin guardar: un guardado que no pasa dejaria la ventana abierta
+                                     If Not f.IsDisposed AndAlso f.Visible Then Ui.Respuestas.Enqueue(DialogResult.No) : f.Close()
                                  End Try
                              End Sub)
         Ui.Run(abrir)
@@ -51,12 +52,16 @@ Public Class FichasTests
     <Fact>
     Public Sub EmpresaGuardaSusDatosYSusCuentasDeBanco()
         Db.Arrancar()
+        Db.Exec("ALTER TABLE CtaBanco ADD CONSTRAINT BancoCorto CHECK (CHAR_LENGTH(Banco) <= 15)")
         DesdeMenu(Of frmFraFichaEmpresa)(Function(m) m.mnuFichaEmpresas,
             Sub(f)
                 Escribir(f.txtNombre, "Talleres Rioja")
                 Pulsar(f, "Guardar")
                 Ui.Pulsar(f.ToolStrip2, "Nuevo")
-                f.txtBanco.Text = "Banco Uno" : f.txtBIC.Text = "BANCESMMXXX" : f.txtIBAN.Text = "ES7620770024003102575766" : f.txtSufijoRecibos.Text = "000"
+                f.txtBanco.Text = "Banco de La Rioja" : f.txtBIC.Text = "BANCESMMXXX" : f.txtIBAN.Text = "ES7620770024003102575766" : f.txtSufijoRecibos.Text = "000"
+                ' La base rechaza el nombre largo: la cuenta que no se guardo no se envia otra vez
+                Ui.Pulsar(f.ToolStrip2, "Guardar")
+                f.txtBanco.Text = "Banco Uno"
                 Ui.Pulsar(f.ToolStrip2, "Guardar")
                 ' La cuenta nueva ya guardada se corrige en su fila: no se anade otra
                 f.dgvCtaBanco.CurrentCell = f.dgvCtaBanco("Banco", 0)
@@ -64,9 +69,15 @@ Public Class FichasTests
                 Ui.Pulsar(f.ToolStrip2, "Guardar")
                 Assert.Equal("Banco Uno Rioja", CStr(Db.Valor("SELECT GROUP_CONCAT(Banco) FROM CtaBanco")))
                 Ui.Pulsar(f.ToolStrip2, "Eliminar")
+                ' Sin NIF no se guarda al salir, y la ficha sigue abierta con lo escrito
+                Escribir(f.txtNIF, "")
+                Pulsar(f, "Salir")
+                Assert.False(f.IsDisposed)
+                Escribir(f.txtNIF, "B26000001")
                 Pulsar(f, "Salir")
             End Sub)
-        Assert.Equal("Talleres Rioja Ap1 Ap2", CStr(Db.Valor("SELECT Cuenta FROM Empresa")))
+        Assert.Contains("Debe introducir el NIF", Ui.Mensajes)
+        Assert.Equal("Talleres Rioja Ap1 Ap2|B26000001", CStr(Db.Valor("SELECT CONCAT(Cuenta, '|', NIF) FROM Empresa")))
         Assert.Equal(0L, CLng(Db.Valor("SELECT COUNT(*) FROM CtaBanco")))
     End Sub
 
@@ -95,6 +106,35 @@ Public Class FichasTests
     End Sub
 
     <Fact>
+    Public Sub ClientesMuestraElClienteGuardadoYNoTocaLoQueLaFichaNoEdita()
+        Db.Arrancar()
+        DesdeMenu(Of frmFraFichaClientes)(Function(m) m.mnuFichasClientes,
+            Sub(f)
+                Pulsar(f, "Nuevo")
+                Escribir(f.txtCodigo, "CLI000002") : Escribir(f.txtNIF, "2J") : Escribir(f.txtNombre, "Zoe")
+                Pulsar(f, "Guardar")
+                Db.Exec("UPDATE Clientes SET dtCom = 5, NCopAlb = 2, NCopFra = 3")
+                ' Ordenada por nombre, la lista no tiene al cliente nuevo al final
+                f.dgvList.Sort(f.dgvList.Columns("Cuenta"), ComponentModel.ListSortDirection.Ascending)
+                Pulsar(f, "Nuevo")
+                Escribir(f.txtCodigo, "CLI000001") : Escribir(f.txtNIF, "1H") : Escribir(f.txtNombre, "Ana")
+                Pulsar(f, "Guardar")
+                Assert.Equal("Ana", f.txtNombre.Text)
+                Pulsar(f, "Siguiente")
+                Escribir(f.txtTelefono, "941000000")
+                Pulsar(f, "Guardar")
+                ' Lo escrito y descartado al volver al listado no sigue en la ficha
+                Escribir(f.txtNombre, "Zoa")
+                Ui.Respuestas.Enqueue(DialogResult.No)
+                f.TabControl1.SelectedIndex = 0
+                f.TabControl1.SelectedIndex = 1
+                Assert.Equal("Zoe", f.txtNombre.Text)
+                Pulsar(f, "Salir")
+            End Sub)
+        Assert.Equal("941000000|5|2|3", CStr(Db.Valor("SELECT CONCAT(Telefono1, '|', dtCom, '|', NCopAlb, '|', NCopFra) FROM Clientes WHERE Codigo = 'CLI000002'")))
+    End Sub
+
+    <Fact>
     Public Sub ClientesNoGuardaOtroClienteConElMismoCodigo()
         Db.Arrancar()
         Db.Exec("INSERT INTO Clientes (Codigo, Cuenta, Nombre, NIF, FP_Id, RIva_Id, CoIng_Id) VALUES ('CLI000001', 'Ana Ruiz', 'Ana', '1H', 1, 1, 1)")
@@ -103,6 +143,8 @@ Public Class FichasTests
                 Pulsar(f, "Nuevo")
                 Escribir(f.txtCodigo, "CLI000001") : Escribir(f.txtNIF, "2J") : Escribir(f.txtNombre, "Luis")
                 Pulsar(f, "Guardar")
+                ' Sale sin guardar: guardar otra vez no cerraria la ficha
+                Ui.Respuestas.Enqueue(DialogResult.No)
                 Pulsar(f, "Salir")
             End Sub)
         Assert.Contains("No se pueden Grabar los datos." & vbCrLf & vbCrLf & "Ya existe un Cliente con ese Codigo.", Ui.Mensajes)
@@ -139,6 +181,30 @@ Public Class FichasTests
                 Escribir(f.txtNombre, "Servicios")
                 Pulsar(f, "Guardar")
                 Assert.Equal(2, f.dgvList.RowCount)
+                Assert.Equal("Servicios", f.txtFicha.Text)
+                Pulsar(f, "Salir")
+            End Sub)
+        Assert.Equal("Venta de Mercaderias,Servicios", CStr(Db.Valor("SELECT GROUP_CONCAT(Nombre ORDER BY CoIng_Id) FROM CoIngresos")))
+    End Sub
+
+    <Fact>
+    Public Sub CuentasDeIngresosMuestraLoGuardadoYNoReenviaLoQueNoSeGuardo()
+        Db.Arrancar()
+        Db.Exec("ALTER TABLE CoIngresos ADD CONSTRAINT NombreCorto CHECK (CHAR_LENGTH(Nombre) <= 20)")
+        DesdeMenu(Of frmFraFichaCoIng)(Function(m) m.mnuFichasCoIngresos,
+            Sub(f)
+                ' Un Nuevo dejado al volver al listado no queda como nombre de la cuenta
+                Pulsar(f, "Nuevo")
+                f.TabControl1.SelectedIndex = 0
+                f.TabControl1.SelectedIndex = 1
+                Assert.Equal("Venta de Mercaderias", f.txtNombre.Text)
+                ' Ordenada por nombre, la cuenta nueva no va al final; la base rechaza el nombre largo
+                f.dgvList.Sort(f.dgvList.Columns("Nombre"), ComponentModel.ListSortDirection.Ascending)
+                Pulsar(f, "Nuevo")
+                Escribir(f.txtNombre, "Servicios de taller 2")
+                Pulsar(f, "Guardar")
+                Escribir(f.txtNombre, "Servicios")
+                Pulsar(f, "Guardar")
                 Assert.Equal("Servicios", f.txtFicha.Text)
                 Pulsar(f, "Salir")
             End Sub)
