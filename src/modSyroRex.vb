@@ -145,7 +145,7 @@ Module modSyroRex
         End If
 
         dblPot = 10 ^ intDec 'Potencia de 10 con los decimales
-        FormatNum = Fix(dblNumero * dblPot * 1 + dblEnt) / dblPot
+        FormatNum = Fix(dblNumero * dblPot + dblEnt) / dblPot
     End Function
 
     ''' <summary>
@@ -643,7 +643,7 @@ Module modSyroRex
                     End If
                 End If
             End While
-            i = i + -3
+            i = i - 3
         Loop
         ' 1000 builds "un mil " and is cut to "mil", giving "Mil". "una mil" is cut the same way.
         If (Left(s, 7) = "un mil ") Then
