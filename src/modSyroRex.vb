@@ -383,7 +383,6 @@ Module modSyroRex
         ' empty text, a non-date and an unknown varTipo all give DatError, and "Id" returns a
         ' Double. Only "Id" catches its own conversion error, so a value Convert.ToBoolean cannot
         ' read throws to the caller.
-        Dim str As String
         ValField = DatError
 
         Try
@@ -400,8 +399,7 @@ Module modSyroRex
             Exit Function
         End Try
 
-        str = varTipo
-        Select Case str
+        Select Case varTipo
             Case Is = "Text"
                 If varDato = "" Then
                     ValField = DatError
