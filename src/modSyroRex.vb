@@ -2189,7 +2189,7 @@ salir1:
                 ' invoice lines and recalculates the totals, and with modifVtos the receipts too.
                 ' That note already has FraNum, so no new header or text line is made.
                 ' FacturarAlbaran closes myConn when it returns.
-                FacturarAlbaran(NumIni, rAlb.FraNum, 0, Now.Date, False, False, modifVtos, False)
+                FacturarAlbaran(NumIni, rAlb.FraNum, FechaFra.FechaAlbaran, Now.Date, False, False, modifVtos, False)
             End If
             Try
                 daAlb.Dispose()
