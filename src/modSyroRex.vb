@@ -1149,7 +1149,7 @@ Module modSyroRex
         Dim lineaFra As Integer
         Dim yaExisteFac As Boolean
 
-        Dim numIdAlb As Long
+        Dim numFra As Long
 
         'Datos necesarios del Albaran
         Dim rAlb As New datAlb
@@ -1232,7 +1232,7 @@ Module modSyroRex
             ' n de fecha" line is added below.
             noFactura = True
             If rAlb.FraNum > 0 Then
-                numIdAlb = rAlb.FraNum
+                numFra = rAlb.FraNum
                 noFactura = False
             End If
 
@@ -1246,13 +1246,13 @@ Module modSyroRex
 
             'Si el albaran esta facturado (rFra.Alb_Id > 0), salimos si la factura no existe 
 
-            If numIdAlb > 0 Then
-                strSQL = "SELECT * FROM Facturas WHERE Numero = " & numIdAlb.ToString
+            If numFra > 0 Then
+                strSQL = "SELECT * FROM Facturas WHERE Numero = " & numFra.ToString
                 daAlb = New MySqlDataAdapter(strSQL, myConn)
                 daAlb.Fill(dSet, "Facturas")
                 If dSet.Tables("Facturas").Rows.Count = 0 Then
                     Avisos = "El Albaran " & numAlbaran & vbCr
-                    Avisos &= " está facturado a la factura " & numIdAlb & vbCr
+                    Avisos &= " está facturado a la factura " & numFra & vbCr
                     Avisos &= "Error : La Factura no se encuentra."
                     MsgBox(Avisos)
                     daAlb.Dispose()
@@ -1262,8 +1262,8 @@ Module modSyroRex
                 'Leemos la Factura existente
                 With dSet.Tables("Facturas").Rows(0)
                     rFra.Fra_Id = .Item("Fra_Id")
-                    rFra.numero = numIdAlb
-                    rAlb.FraNum = numIdAlb
+                    rFra.numero = numFra
+                    rAlb.FraNum = numFra
                     rFra.fecha = .Item("Fecha")
                     rFra.FP_Id = .Item("FP_Id")
                     rFra.Cl_Id = .Item("Cl_Id")
@@ -1278,7 +1278,7 @@ Module modSyroRex
                 ' the next invoice's date. With no next invoice, the note date is taken. The new
                 ' date is held in rFra and used for the receipts.
                 If rAlb.fecha > rFra.fecha Then
-                    strSQL = "SELECT Fecha FROM Facturas WHERE Numero > " & numIdAlb.ToString & " ORDER BY Numero LIMIT 1"
+                    strSQL = "SELECT Fecha FROM Facturas WHERE Numero > " & numFra.ToString & " ORDER BY Numero LIMIT 1"
                     dARec = New MySqlDataAdapter(strSQL, myConn)
                     dARec.Fill(dSet, "Fecha")
                     If dSet.Tables("Fecha").Rows.Count = 0 Then
@@ -1308,7 +1308,7 @@ Module modSyroRex
 
             'COMPROBAR EL NÚMERO ASIGNADO A LA FACTURA
             '4º) Comprobar el numero de la factura
-            If numIdAlb = 0 And numFactura > 0 Then
+            If numFra = 0 And numFactura > 0 Then
                 'preguntamos si ya existe la factura
                 strSQL = "SELECT * FROM Facturas WHERE Numero = " & numFactura.ToString
                 daAlb = New MySqlDataAdapter(strSQL, myConn)
@@ -1320,7 +1320,7 @@ Module modSyroRex
                 daAlb.Fill(dSet, "Facturas")
                 If dSet.Tables("Facturas").Rows.Count = 0 Then
                     'Creamos la Cabecera de la Factura
-                    numIdAlb = numFactura
+                    numFra = numFactura
                     rFra.numero = numFactura
                     rFra.fecha = rAlb.fecha
                     rFra.FP_Id = rAlb.FP_Id
@@ -1351,7 +1351,7 @@ Module modSyroRex
                         comando.Dispose()
                     End If
                     'Comprobar la fecha si es mayor que la siguiente factura
-                    strSQL = "SELECT Min(Fecha) AS MaxFecha FROM Facturas WHERE Numero > " & numIdAlb.ToString
+                    strSQL = "SELECT Min(Fecha) AS MaxFecha FROM Facturas WHERE Numero > " & numFra.ToString
                     comando = New MySqlCommand(strSQL, myConn)
                     Try
                         ultFecha = comando.ExecuteScalar()
@@ -1365,7 +1365,7 @@ Module modSyroRex
                     Catch ex As Exception
                     End Try
                     'Comprobamos la fecha para la fecha anterior
-                    comando.CommandText = "SELECT Max(Fecha) AS MaxFecha FROM Facturas WHERE Numero < " & numIdAlb.ToString
+                    comando.CommandText = "SELECT Max(Fecha) AS MaxFecha FROM Facturas WHERE Numero < " & numFra.ToString
                     Try
                         ultFecha = comando.ExecuteScalar()
                         If rFra.fecha < ultFecha Then rFra.fecha = ultFecha
@@ -1392,7 +1392,7 @@ Module modSyroRex
 
                     ' The generated Fra_Id is never copied into dRow, so it is read back by
                     ' invoice number. Numero must be unique in Facturas for this lookup to work.
-                    strSQL = "SELECT Fra_Id FROM Facturas WHERE Numero = " & numIdAlb.ToString
+                    strSQL = "SELECT Fra_Id FROM Facturas WHERE Numero = " & numFra.ToString
                     comando = New MySqlCommand(strSQL, myConn)
                     numCFraID = comando.ExecuteScalar
 
@@ -1401,11 +1401,11 @@ Module modSyroRex
                     rFra.Fra_Id = numCFraID
                     yaExisteFac = True
                 Else
-                    numIdAlb = numFactura
+                    numFra = numFactura
                     rFra.numero = numFactura
                     With dSet.Tables("Facturas").Rows(0)
                         rFra.Fra_Id = .Item("Fra_Id")
-                        rAlb.FraNum = numIdAlb
+                        rAlb.FraNum = numFra
                         rFra.fecha = .Item("Fecha")
                         rFra.FP_Id = .Item("FP_Id")
                         rFra.Cl_Id = .Item("Cl_Id")
@@ -1419,7 +1419,7 @@ Module modSyroRex
                     ' Same forward move as for an already invoiced note, but here the new date is
                     ' saved to the header. With no next invoice, the note date is taken.
                     If rAlb.fecha > rFra.fecha Then
-                        strSQL = "SELECT Min(Fecha) AS MaxFecha FROM Facturas WHERE Numero > " & numIdAlb.ToString
+                        strSQL = "SELECT Min(Fecha) AS MaxFecha FROM Facturas WHERE Numero > " & numFra.ToString
                         comando = New MySqlCommand(strSQL, myConn)
                         Try
                             ultFecha = comando.ExecuteScalar()
@@ -1448,7 +1448,7 @@ Module modSyroRex
                 End Try
             End If
             '5º) Tercera opcion Numero Automatico
-            If numIdAlb = 0 Then
+            If numFra = 0 Then
                 ' The automatic number is the highest Numero in the whole table plus 1, so
                 ' numbering does not restart each year. The very first invoice is number 1 and
                 ' starts from 1 January of the current year.
@@ -1468,7 +1468,7 @@ Module modSyroRex
                     ultFecha = "01/01/" & Now.Year.ToString
                 End If
 
-                numIdAlb = NumIni + 1
+                numFra = NumIni + 1
 
                 ' The note date is used for FechaAlbaran or any other value, and FechaFactura for
                 ' FechaIntro. In every case the date is raised to the latest invoice date when it
@@ -1495,7 +1495,7 @@ Module modSyroRex
                     End If
                 End If
 
-                rFra.numero = numIdAlb
+                rFra.numero = numFra
                 rFra.Cl_Id = rAlb.Cl_Id
                 rFra.FP_Id = rAlb.FP_Id
                 rFra.RIva_Id = rAlb.RIva_Id
@@ -1525,7 +1525,7 @@ Module modSyroRex
                 daAlb.Update(dSet, "Facturas")
                 dRow = Nothing
 
-                strSQL = "SELECT Fra_Id FROM Facturas WHERE Numero = " & numIdAlb.ToString
+                strSQL = "SELECT Fra_Id FROM Facturas WHERE Numero = " & numFra.ToString
                 comando = New MySqlCommand(strSQL, myConn)
                 numCFraID = comando.ExecuteScalar
                 comando.Dispose()
@@ -1540,7 +1540,7 @@ Module modSyroRex
                 Catch ex As Exception
                 End Try
             End If
-            numFactura = numIdAlb
+            numFactura = numFra
             'Preparar los detalles del Albaran para mover a la factura
             If noFactura = True Then
                 'Inserta una linea para incluir el numero del albaran si la factura se hace en diferido
@@ -1712,7 +1712,7 @@ Module modSyroRex
             End If
             'MOVER EL RESTO DE LINEAS
             'Actualizamos el Albaran
-            strSQL = "UPDATE Albaranes SET FraNum = " & numIdAlb.ToString
+            strSQL = "UPDATE Albaranes SET FraNum = " & numFra.ToString
             strSQL &= " WHERE Albaranes.Alb_Id = " & rAlb.Alb_Id.ToString
             comando = New MySqlCommand(strSQL, myConn)
             comando.ExecuteNonQuery()
