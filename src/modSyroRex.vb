@@ -2059,7 +2059,7 @@ salir1:
         Dim plazos As Integer
 
         Dim numLineaAlb As Integer
-        Dim textoAlb, auxNumFac As String
+        Dim textoAlb, Avisos As String
         Dim NumF, NumIni As Integer
 
         Dim daCFra As MySqlDataAdapter
@@ -2120,9 +2120,9 @@ salir1:
 
             If rAlb.FraNum = 0 Then
                 'Albaran no está facturado Da Error
-                auxNumFac = "El Albaran " & numAlbaran
-                auxNumFac &= " no está facturado."
-                MsgBox(auxNumFac)
+                Avisos = "El Albaran " & numAlbaran
+                Avisos &= " no está facturado."
+                MsgBox(Avisos)
                 numAlbaran = 0
                 GoTo salir
             End If
