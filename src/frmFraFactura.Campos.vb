@@ -80,7 +80,7 @@ Partial Public Class frmFraFactura
         Dim Numero As Long
         Dim Permitidos As String
 
-        If e.KeyChar = Convert.ToChar(13) Then 'Es INTRO
+        If e.KeyChar = Convert.ToChar(Keys.Enter) Then 'Es INTRO
             If mNumFraChange Then
                 Numero = ValCDbl(txtNumFra.Text)
                 ' A value of zero or less starts a new invoice instead of opening one.
@@ -109,7 +109,7 @@ Partial Public Class frmFraFactura
         mFichaChange = True
         mNumFraChange = True
         ' Backspace is let through unchanged.
-        If e.KeyChar = Convert.ToChar(8) Then 'Es retroceso
+        If e.KeyChar = Convert.ToChar(Keys.Back) Then 'Es retroceso
         Else
             Permitidos = "1234567890"
             If Permitidos.IndexOf(e.KeyChar) = -1 Then
@@ -122,8 +122,8 @@ Partial Public Class frmFraFactura
         Dim Permitidos As String
 
         mFichaChange = True
-        If e.KeyChar = Convert.ToChar(8) Then
-        ElseIf e.KeyChar = Convert.ToChar(13) Then
+        If e.KeyChar = Convert.ToChar(Keys.Back) Then
+        ElseIf e.KeyChar = Convert.ToChar(Keys.Enter) Then
             txtFechaFra.SelectionLength = 0
             ' Enter and losing focus both pass the text through ValCDate with today's date, so
             ' both give the same result.
@@ -204,8 +204,8 @@ Partial Public Class frmFraFactura
 
         txt = sender
         mFichaChange = True
-        If e.KeyChar = Convert.ToChar(8) Then
-        ElseIf e.KeyChar = Convert.ToChar(13) Then
+        If e.KeyChar = Convert.ToChar(Keys.Back) Then
+        ElseIf e.KeyChar = Convert.ToChar(Keys.Enter) Then
             ' Read as Recalcular reads it, so an empty or unreadable value counts as 0.
             num = ValCDbl(txt.Text)
             num = FormatNum(num, 2, True)
