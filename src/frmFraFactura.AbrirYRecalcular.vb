@@ -458,7 +458,7 @@ Salir:
       Dim sql As String
       Dim iComm As MySqlCommand
       Dim oDat As DateTime
-      Dim oNumAlb As Long
+      Dim oNumFra As Long
 
       Me.Cursor = Cursors.WaitCursor
 
@@ -470,14 +470,14 @@ Salir:
          End If
          ' On an empty table, Max returns DBNull. Converting that to Long throws, so the Catch
          ' starts numbering at 1 with the fiscal-year date.
-         oNumAlb = iComm.ExecuteScalar
+         oNumFra = iComm.ExecuteScalar
          iComm.CommandText = "SELECT Max(Fecha) AS MaxFecha FROM Facturas"
          oDat = ValCDate(iComm.ExecuteScalar, "E", dateEjer)
          ' The new number is one past the highest stored number. The date defaults to the latest
          ' invoice date.
-         oNumAlb += 1
+         oNumFra += 1
       Catch ex As Exception
-         oNumAlb = 1
+         oNumFra = 1
          oDat = dateEjer
       End Try
 
@@ -485,7 +485,7 @@ Salir:
          myConn.Close()
       End If
 
-      txtNumFra.Text = Format(oNumAlb, "00000")
+      txtNumFra.Text = Format(oNumFra, "00000")
       txtFechaFra.Text = oDat
       txtObservCliente.Text = ""
       txtObservFacturaInt.Text = ""
