@@ -16,7 +16,7 @@ Partial Class frmFraFactura
         Me.mnuFichaImprimir = New System.Windows.Forms.ToolStripButton()
         Me.mnuFichaSalir = New System.Windows.Forms.ToolStripButton()
         Me.Panel1 = New System.Windows.Forms.Panel()
-        Me.lblNumAlb = New System.Windows.Forms.Label()
+        Me.lblNumFra = New System.Windows.Forms.Label()
         Me.txtNumFra = New System.Windows.Forms.TextBox()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.txtFechaFra = New System.Windows.Forms.TextBox()
@@ -181,7 +181,7 @@ Partial Class frmFraFactura
         '
         'Panel1
         '
-        Me.Panel1.Controls.Add(Me.lblNumAlb)
+        Me.Panel1.Controls.Add(Me.lblNumFra)
         Me.Panel1.Controls.Add(Me.txtNumFra)
         Me.Panel1.Controls.Add(Me.Label1)
         Me.Panel1.Controls.Add(Me.txtFechaFra)
@@ -200,14 +200,14 @@ Partial Class frmFraFactura
         Me.Panel1.Size = New System.Drawing.Size(1234, 100)
         Me.Panel1.TabIndex = 1
         '
-        'lblNumAlb
+        'lblNumFra
         '
-        Me.lblNumAlb.AutoSize = True
-        Me.lblNumAlb.Location = New System.Drawing.Point(12, 14)
-        Me.lblNumAlb.Name = "lblNumAlb"
-        Me.lblNumAlb.Size = New System.Drawing.Size(60, 13)
-        Me.lblNumAlb.TabIndex = 0
-        Me.lblNumAlb.Text = "Factura Nº"
+        Me.lblNumFra.AutoSize = True
+        Me.lblNumFra.Location = New System.Drawing.Point(12, 14)
+        Me.lblNumFra.Name = "lblNumFra"
+        Me.lblNumFra.Size = New System.Drawing.Size(60, 13)
+        Me.lblNumFra.TabIndex = 0
+        Me.lblNumFra.Text = "Factura Nº"
         '
         'txtNumFra
         '

@@ -2,7 +2,7 @@ Partial Class frmFraFactura
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents lblNumAlb As System.Windows.Forms.Label
+    Friend WithEvents lblNumFra As System.Windows.Forms.Label
     Friend WithEvents btnFechaFra As System.Windows.Forms.Button
     Friend WithEvents txtFechaFra As System.Windows.Forms.TextBox
     Friend WithEvents txtNumFra As System.Windows.Forms.TextBox
