@@ -11,7 +11,6 @@ Partial Public Class frmFraFactura
 
 #Region " Operaciones Detalles "
     Private Sub dgvDetalles_CellBeginEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvDetalles.CellBeginEdit
-        Dim Newval As String
         Dim ValAct As Double
 
         ' Checked first, so a delivery-note line neither appends a row nor marks the invoice as
@@ -48,8 +47,7 @@ Partial Public Class frmFraFactura
                     ValAct = Convert.ToDouble(dgvDetalles(e.ColumnIndex, e.RowIndex).Value)
                     ' Drops the group separators that CellEndEdit adds with "#,##0.00", so the
                     ' editor text holds at most one separator, which the KeyPress filter requires.
-                    Newval = Format(ValAct, "###0.00")
-                    dgvDetalles(e.ColumnIndex, e.RowIndex).Value = Newval
+                    dgvDetalles(e.ColumnIndex, e.RowIndex).Value = Format(ValAct, "###0.00")
                 End If
         End Select
 
@@ -62,7 +60,6 @@ Partial Public Class frmFraFactura
     Private Sub dgvDetalles_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetalles.CellEndEdit
         Dim i As Integer
         Dim dto, imp, pre, unid As Double
-        Dim sval As String
 
         Select Case dgvDetalles.Columns(e.ColumnIndex).Name
             Case "Concepto"
@@ -103,8 +100,7 @@ Partial Public Class frmFraFactura
                 If Trim(dgvDetalles(e.ColumnIndex, e.RowIndex).Value) <> "" Then
 
                     pre = ValCDbl(dgvDetalles(e.ColumnIndex, e.RowIndex).Value)
-                    sval = pre.ToString("#,##0.00")
-                    dgvDetalles(e.ColumnIndex, e.RowIndex).Value = sval
+                    dgvDetalles(e.ColumnIndex, e.RowIndex).Value = pre.ToString("#,##0.00")
                 End If
 
                 i = dgvDetalles.CurrentRow.Index
