@@ -448,7 +448,7 @@ Partial Public Class frmFraRemesas
     End Sub
 
     Private Sub dgvRecibos_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvRecibos.ColumnHeaderMouseClick
-        Dim Ctrl1 As Boolean = False
+        Dim SelNuevo As Boolean = False
         Dim Estat As Boolean
 
         Dim Dr As DataRow
@@ -461,10 +461,10 @@ Partial Public Class frmFraRemesas
         If dgvRecibos.Rows.Count = 0 Then
         Else
             If e.Button = Windows.Forms.MouseButtons.Left Then
-                Ctrl1 = True
+                SelNuevo = True
                 Estat = False
             Else
-                Ctrl1 = False
+                SelNuevo = False
                 Estat = True
             End If
             Try
@@ -477,7 +477,7 @@ Partial Public Class frmFraRemesas
                             ' so it raises an error shown by the MsgBox below, and the rows after
                             ' it keep their old value.
                             If Dr("Sel") = Estat Then
-                                Dr("Sel") = Ctrl1
+                                Dr("Sel") = SelNuevo
                             End If
                         Next
                 End Select
