@@ -21,9 +21,7 @@ Partial Public Class frmFraRemesas
         cadena = Replace(cadena, "Ç", "C")
         cadena = Replace(cadena, "ç", "c")
         Dim strSalida As String = ""
-        Dim long1 As Integer = 1
-        Dim long3 As Integer = Len(cadena)
-        For i = long1 To long3
+        For i = 1 To Len(cadena)
             ' The upper-case copy is used only for matching; the character appended keeps its
             ' original case.
             Dim caracter As String = UCase(Mid(cadena, i, 1))
