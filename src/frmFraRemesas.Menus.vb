@@ -278,8 +278,8 @@ Partial Public Class frmFraRemesas
 
         ' The check digits are 98 minus the remainder. A remainder of 16 gives "82", and the
         ' largest remainder, 96, gives 2, which is padded to "02".
-        variation = 98 - CInt(Mod97(mS))
-        mChar = CInt(variation).ToString.PadLeft(2, "0")
+        variation = 98 - Mod97(mS)
+        mChar = variation.ToString.PadLeft(2, "0")
 
         IdentificadorAcreedorPresentador = "ES" & mChar & sufijo & nif
 
