@@ -258,21 +258,21 @@ Partial Public Class frmFraRemesas
                      ) As String
 
         Dim IdentificadorAcreedorPresentador As String = ""
-        Dim mBIC As String
+        Dim mNifES As String
         Dim mChar As String
         Dim mS As String
         Dim variation As Integer
         ' Short suffixes are zero-padded, so "1" becomes "001". Longer suffixes are not truncated.
         sufijo = sufijo.PadLeft(3, "0")
-        mBIC = nif & "ES00"
+        mNifES = nif & "ES00"
         mS = ""
         ' Letters are replaced by two-digit numbers and digits are kept, so "ES00" turns into
         ' "142800".
-        For variation = 1 To Len(mBIC)
-            If Not IsNumeric(Mid(mBIC, variation, 1)) Then
-                mS = mS & Letra_to_numero(Mid(mBIC, variation, 1))
+        For variation = 1 To Len(mNifES)
+            If Not IsNumeric(Mid(mNifES, variation, 1)) Then
+                mS = mS & Letra_to_numero(Mid(mNifES, variation, 1))
             Else
-                mS = mS & (Mid(mBIC, variation, 1))
+                mS = mS & (Mid(mNifES, variation, 1))
             End If
         Next
 
