@@ -258,28 +258,28 @@ Partial Public Class frmFraRemesas
                      ) As String
 
         Dim IdentificadorAcreedorPresentador As String = ""
-        Dim mBIC As String
+        Dim mNifES As String
         Dim mChar As String
         Dim mS As String
         Dim variation As Integer
         ' Short suffixes are zero-padded, so "1" becomes "001". Longer suffixes are not truncated.
         sufijo = sufijo.PadLeft(3, "0")
-        mBIC = nif & "ES00"
+        mNifES = nif & "ES00"
         mS = ""
         ' Letters are replaced by two-digit numbers and digits are kept, so "ES00" turns into
         ' "142800".
-        For variation = 1 To Len(mBIC)
-            If Not IsNumeric(Mid(mBIC, variation, 1)) Then
-                mS = mS & Letra_to_numero(Mid(mBIC, variation, 1))
+        For variation = 1 To Len(mNifES)
+            If Not IsNumeric(Mid(mNifES, variation, 1)) Then
+                mS = mS & Letra_to_numero(Mid(mNifES, variation, 1))
             Else
-                mS = mS & (Mid(mBIC, variation, 1))
+                mS = mS & (Mid(mNifES, variation, 1))
             End If
         Next
 
         ' The check digits are 98 minus the remainder. A remainder of 16 gives "82", and the
         ' largest remainder, 96, gives 2, which is padded to "02".
-        variation = 98 - CInt(Mod97(mS))
-        mChar = CInt(variation).ToString.PadLeft(2, "0")
+        variation = 98 - Mod97(mS)
+        mChar = variation.ToString.PadLeft(2, "0")
 
         IdentificadorAcreedorPresentador = "ES" & mChar & sufijo & nif
 
