@@ -334,7 +334,7 @@ Public Class frmFraEmiAlb
                                 ByVal e As System.EventArgs) _
                                 Handles btnMostrar.Click
 
-        Dim Nodos As Boolean = False
+        Dim Hay As Boolean = False
         Dim strQryFrom As String                'Cadena Qry. From
         Dim comm As MySqlCommand                'Objeto de MySQL
         Dim importe As Double
@@ -356,13 +356,13 @@ Public Class frmFraEmiAlb
                     ' The filter uses the Cl_Id of the customer last picked from the list, not the
                     ' text typed in txtCliente.
                     strQryFrom += " (Albaranes.Cl_Id = " & CStr(mregCli.Cl_Id) & ")"
-                    Nodos = True
+                    Hay = True
                 End If
 
                 If chkNumFacturas.Checked Then
-                    ' Nodos tells whether a condition is already present, so " AND" is only
+                    ' Hay tells whether a condition is already present, so " AND" is only
                     ' inserted between conditions.
-                    If Nodos Then
+                    If Hay Then
                         strQryFrom += " AND"
                     End If
                     ' Val turns empty text into 0. InvariantCulture keeps a decimal comma out of
@@ -370,27 +370,27 @@ Public Class frmFraEmiAlb
                     strQryFrom += " (Albaranes.Numero BETWEEN " _
                     & Val(Me.txtNumFraIni.Text).ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND " _
                     & Val(Me.txtNumFraFin.Text).ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
-                    Nodos = True
+                    Hay = True
                 End If
 
                 If chkFechasFacturas.Checked Then
-                    If Nodos Then
+                    If Hay Then
                         strQryFrom += " AND"
                     End If
                     strQryFrom += " (Albaranes.Fecha BETWEEN " _
                     & "'" & FechaInicio & "' AND '" _
                     & FechaFinal & "')"
-                    Nodos = True
+                    Hay = True
                 End If
 
                 If chkSelec.Checked Then
-                    If Nodos Then
+                    If Hay Then
                         strQryFrom += " AND"
                     End If
                     ' This filter reads Sel as stored in the database, not ticks still unsaved in
                     ' the grid.
                     strQryFrom += " (Albaranes.Sel = True)"
-                    Nodos = True
+                    Hay = True
                 End If
 
             End If
@@ -426,7 +426,7 @@ Public Class frmFraEmiAlb
                 strQryImpr = strQry
             Else
                 ' Without any filter there is no WHERE yet, so one has to be opened.
-                If Nodos Then
+                If Hay Then
                     strQryFrom += " AND (Albaranes.Sel = True)"
                 Else
                     strQryFrom += " WHERE (Albaranes.Sel = True)"
