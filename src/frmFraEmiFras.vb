@@ -408,7 +408,7 @@ Public Class frmFraEmiFras
     '------------------------------------------------------------------
     Private Sub dgvFacturas_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvFacturas.ColumnHeaderMouseClick
         Dim Sel As Boolean = False
-        Dim dgvr As Data.DataRow
+        Dim myRow As Data.DataRow
         Dim SelPara As Boolean
 
         ' Ending the edit first commits a checkbox that is still in edit, so the bulk change does
@@ -430,16 +430,16 @@ Public Class frmFraEmiFras
             Select Case dgvFacturas.Columns(e.ColumnIndex).Name
 
                 Case "Sel"
-                    For Each dgvr In dsListado.Tables("Facturas").Rows
-                        If dgvr("Sel") = SelPara Then
-                            dgvr("Sel") = Sel
+                    For Each myRow In dsListado.Tables("Facturas").Rows
+                        If myRow("Sel") = SelPara Then
+                            myRow("Sel") = Sel
                         End If
                     Next
 
                 Case "Impr"
-                    For Each dgvr In dsListado.Tables("Facturas").Rows
-                        If dgvr("Impr") = SelPara Then
-                            dgvr("Impr") = Sel
+                    For Each myRow In dsListado.Tables("Facturas").Rows
+                        If myRow("Impr") = SelPara Then
+                            myRow("Impr") = Sel
                         End If
                     Next
             End Select
