@@ -60,7 +60,7 @@ Public Class frmFraEmiFras
     Private strMensaje As String
     Private tipbtnListClientes As ToolTip
     Private tipbtnGuardarList As ToolTip
-    Private maxLineaAlb As Integer
+    Private maxLineaFra As Integer
     ''' <summary>
     ''' This is the full path of the Facturae file being produced; GenerarFacturaeXML writes to it.
     ''' </summary>
@@ -906,7 +906,7 @@ Public Class frmFraEmiFras
             tblclone = dsBase.Tables("coDetalles").Copy
             tblclone.TableName = "clonecoDetalles"
             ' This is the number of detail lines of the invoice just opened.
-            maxLineaAlb = tblclone.Rows.Count
+            maxLineaFra = tblclone.Rows.Count
             Try
                 daFacturas.Dispose()
             Catch ex As Exception
