@@ -60,7 +60,7 @@ Public Class frmFraEmiFras
     Private strMensaje As String
     Private tipbtnListClientes As ToolTip
     Private tipbtnGuardarList As ToolTip
-    Private maxLineaAlb As Integer
+    Private maxLineaFra As Integer
     ''' <summary>
     ''' This is the full path of the Facturae file being produced; GenerarFacturaeXML writes to it.
     ''' </summary>
@@ -408,7 +408,7 @@ Public Class frmFraEmiFras
     '------------------------------------------------------------------
     Private Sub dgvFacturas_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvFacturas.ColumnHeaderMouseClick
         Dim Sel As Boolean = False
-        Dim dgvr As Data.DataRow
+        Dim myRow As Data.DataRow
         Dim SelPara As Boolean
 
         ' Ending the edit first commits a checkbox that is still in edit, so the bulk change does
@@ -430,16 +430,16 @@ Public Class frmFraEmiFras
             Select Case dgvFacturas.Columns(e.ColumnIndex).Name
 
                 Case "Sel"
-                    For Each dgvr In dsListado.Tables("Facturas").Rows
-                        If dgvr("Sel") = SelPara Then
-                            dgvr("Sel") = Sel
+                    For Each myRow In dsListado.Tables("Facturas").Rows
+                        If myRow("Sel") = SelPara Then
+                            myRow("Sel") = Sel
                         End If
                     Next
 
                 Case "Impr"
-                    For Each dgvr In dsListado.Tables("Facturas").Rows
-                        If dgvr("Impr") = SelPara Then
-                            dgvr("Impr") = Sel
+                    For Each myRow In dsListado.Tables("Facturas").Rows
+                        If myRow("Impr") = SelPara Then
+                            myRow("Impr") = Sel
                         End If
                     Next
             End Select
@@ -906,7 +906,7 @@ Public Class frmFraEmiFras
             tblclone = dsBase.Tables("coDetalles").Copy
             tblclone.TableName = "clonecoDetalles"
             ' This is the number of detail lines of the invoice just opened.
-            maxLineaAlb = tblclone.Rows.Count
+            maxLineaFra = tblclone.Rows.Count
             Try
                 daFacturas.Dispose()
             Catch ex As Exception
