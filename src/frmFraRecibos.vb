@@ -559,8 +559,7 @@ Public Class frmFraRecibos
     ''' runs.
     ''' </summary>
     Private Sub ToolStrip1_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked
-        Dim clickedItem As String = e.ClickedItem.Text
-        Select Case clickedItem
+        Select Case e.ClickedItem.Text
             Case "Nuevo"
                 Me.Cursor = Cursors.WaitCursor
                 BorrarDatos()
