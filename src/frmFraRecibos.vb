@@ -267,7 +267,7 @@ Public Class frmFraRecibos
     ''' </summary>
     Private Sub dgvRecibos_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvRecibos.ColumnHeaderMouseClick
         Dim SelValue As Boolean = False
-        Dim SelNewValue As Boolean
+        Dim SelOldValue As Boolean
         ' Commits a checkbox still being edited, so the loop sees its value.
         If dgvRecibos.IsCurrentCellInEditMode Then
             dgvRecibos.EndEdit()
@@ -277,23 +277,23 @@ Public Class frmFraRecibos
         End If
         If e.Button = Windows.Forms.MouseButtons.Left Then
             SelValue = True
-            SelNewValue = False
+            SelOldValue = False
         Else
             SelValue = False
-            SelNewValue = True
+            SelOldValue = True
         End If
         Try
             Dim ColumName As String = dgvRecibos.Columns(e.ColumnIndex).Name
 
             If ColumName = "Sel" Then
                 For Each dr As DataRow In dsBase.Tables("Recibos").Rows
-                    If dr("Sel") = SelNewValue Then
+                    If dr("Sel") = SelOldValue Then
                         dr("Sel") = SelValue
                     End If
                 Next
             ElseIf ColumName = "Impr" Then
                 For Each dr As DataRow In dsBase.Tables("Recibos").Rows
-                    If dr("Impr") = SelNewValue Then
+                    If dr("Impr") = SelOldValue Then
                         dr("Impr") = SelValue
                     End If
                 Next
