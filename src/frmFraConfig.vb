@@ -231,26 +231,26 @@ Public Class frmFraConfig
 
     Private Sub btnGuardar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGuardar.Click
 
-        Dim objFileWrite As New System.IO.FileStream(strArchivoConfigW, IO.FileMode.Create)
-        Dim objFileReader As New System.IO.BinaryWriter(objFileWrite)
+        Dim objFileStream As New System.IO.FileStream(strArchivoConfigW, IO.FileMode.Create)
+        Dim objFileWriter As New System.IO.BinaryWriter(objFileStream)
         Dim DateTime0, DateTime1 As Double
         Try
-            objFileReader.Write(txtCodigo.Text)
-            objFileReader.Write(txtBaseDatos.Text)
-            objFileReader.Write(txtUsuario.Text)
+            objFileWriter.Write(txtCodigo.Text)
+            objFileWriter.Write(txtBaseDatos.Text)
+            objFileWriter.Write(txtUsuario.Text)
             If chkGuardarContraseña.CheckState = CheckState.Checked Then
                 If txtContraseña.Text.Trim = "" Then
-                    objFileReader.Write("XXXX")
+                    objFileWriter.Write("XXXX")
                 Else
-                    objFileReader.Write(txtContraseña.Text)
+                    objFileWriter.Write(txtContraseña.Text)
                 End If
             Else
-                objFileReader.Write("XXXX")
+                objFileWriter.Write("XXXX")
             End If
         Catch ex As Exception
         End Try
-        objFileReader.Close()
-        objFileWrite.Close()
+        objFileWriter.Close()
+        objFileStream.Close()
 
         frmFraMensaje.lblMensaje.Text = "Datos Guardados"
         frmFraMensaje.Show()
