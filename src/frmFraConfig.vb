@@ -233,7 +233,7 @@ Public Class frmFraConfig
 
         Dim objFileStream As New System.IO.FileStream(strArchivoConfigW, IO.FileMode.Create)
         Dim objFileWriter As New System.IO.BinaryWriter(objFileStream)
-        Dim DateTime0, DateTime1 As Double
+        Dim dblInicio, dblActual As Double
         Try
             objFileWriter.Write(txtCodigo.Text)
             objFileWriter.Write(txtBaseDatos.Text)
@@ -254,10 +254,10 @@ Public Class frmFraConfig
 
         frmFraMensaje.lblMensaje.Text = "Datos Guardados"
         frmFraMensaje.Show()
-        DateTime0 = Int(DateAndTime.Timer)
+        dblInicio = Int(DateAndTime.Timer)
         Do
-            DateTime1 = DateAndTime.Timer
-        Loop Until DateTime1 - DateTime0 >= 1
+            dblActual = DateAndTime.Timer
+        Loop Until dblActual - dblInicio >= 1
 
         frmFraMensaje.Close()
     End Sub
