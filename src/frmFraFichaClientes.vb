@@ -1003,7 +1003,7 @@ Public Class frmFraFichaClientes
     ''' Escape closes the search panel; Enter sets the row filter on the list.
     ''' </summary>
     Private Sub txtFind_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFind.KeyPress
-        Dim strSort As String
+        Dim strFiltro As String
         If e.KeyChar = Convert.ToChar(Keys.Escape) Then
             e.Handled = True
             pnlFind.Hide()
@@ -1013,32 +1013,32 @@ Public Class frmFraFichaClientes
         'Si la tecla pulsada es Intro
         If e.KeyChar = Convert.ToChar(Keys.Enter) Then
             Try
-                strSort = dgvList.Columns(mColumFiltro).Name
+                strFiltro = dgvList.Columns(mColumFiltro).Name
                 ' Tables(0) is "CoClientes", the first table filled.
-                If dsBase.Tables(0).Columns(strSort).DataType Is GetType(String) Then
+                If dsBase.Tables(0).Columns(strFiltro).DataType Is GetType(String) Then
                     If txtFind.Text = "" Then
-                        strSort = ""
+                        strFiltro = ""
                     Else
                         ' Text columns match anywhere in the value: "ana" gives Cuenta like
                         ' '*ana*'.
-                        strSort = strSort & " like '*" & txtFind.Text & "*'"
+                        strFiltro = strFiltro & " like '*" & txtFind.Text & "*'"
                     End If
                 Else
                     If txtFind.Text = "" Then
-                        strSort = ""
+                        strFiltro = ""
                     Else
                         ' With no =, < or >, the text is an exact match: 5 gives "col = 5".
                         ' Otherwise it is appended as typed: ">5" gives "col >5".
                         If txtFind.Text.IndexOf("=") = -1 And txtFind.Text.IndexOf("<") = -1 And txtFind.Text.IndexOf(">") = -1 Then
-                            strSort = strSort & " = " & txtFind.Text
+                            strFiltro = strFiltro & " = " & txtFind.Text
                         Else
-                            strSort = strSort & " " & txtFind.Text
+                            strFiltro = strFiltro & " " & txtFind.Text
                         End If
                     End If
                 End If
                 ' An empty string removes the filter. An invalid expression throws before the
                 ' panel closes, and the error is ignored.
-                dsBase.Tables(0).DefaultView.RowFilter = strSort
+                dsBase.Tables(0).DefaultView.RowFilter = strFiltro
                 e.Handled = True
                 pnlFind.Hide()
                 dgvList.Focus()
