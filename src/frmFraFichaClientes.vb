@@ -563,7 +563,7 @@ Public Class frmFraFichaClientes
             dsBase.Tables("CoIngresos").Clear()
             daDatos.Dispose()
 
-        Catch exec As Exception
+        Catch ex As Exception
 
         End Try
 
