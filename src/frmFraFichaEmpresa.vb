@@ -617,7 +617,7 @@ Public Class frmFraFichaEmpresa
 
     Private Sub txtRet_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRet.KeyPress
         Dim ctl As TextBox
-        Dim numAux1 As String = "1234567890.,-" & Convert.ToChar(Keys.Back)
+        Dim strValidChars As String = "1234567890.,-" & Convert.ToChar(Keys.Back)
         Dim espacio As Integer
         ctl = sender
         mFichaChange = True
@@ -640,7 +640,7 @@ Public Class frmFraFichaEmpresa
             '   Si el caracter pulsado no es un número (o '.', ',', '-' o <-) entonces
             '   se descarta el caracter pulsado.
             '--------------------------------------------------------------------
-            If numAux1.Contains(e.KeyChar) = False Then
+            If strValidChars.Contains(e.KeyChar) = False Then
 
                 e.Handled = True
 
