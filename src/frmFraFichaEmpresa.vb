@@ -618,7 +618,7 @@ Public Class frmFraFichaEmpresa
     Private Sub txtRet_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRet.KeyPress
         Dim ctl As TextBox
         Dim strValidChars As String = "1234567890.,-" & Convert.ToChar(Keys.Back)
-        Dim espacio As Integer
+        Dim pos As Integer
         ctl = sender
         mFichaChange = True
 
@@ -658,11 +658,11 @@ Public Class frmFraFichaEmpresa
                             '-------------------------------------------------
                             e.KeyChar = ","
 
-                            espacio = ctl.Text.IndexOf(e.KeyChar)
+                            pos = ctl.Text.IndexOf(e.KeyChar)
 
-                            If espacio >= 0 Then
+                            If pos >= 0 Then
                                 ctl.SelectionLength = 0
-                                ctl.SelectionStart = espacio + 1
+                                ctl.SelectionStart = pos + 1
                                 e.Handled = True
                             End If
 
