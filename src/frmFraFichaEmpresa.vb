@@ -483,9 +483,8 @@ Public Class frmFraFichaEmpresa
 
     End Sub
     Private Sub ToolStrip2_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip2.ItemClicked
-        Dim strItem As String = e.ClickedItem.Text
 
-        Select Case strItem
+        Select Case e.ClickedItem.Text
             Case "Nuevo"
                 ' GuardarCtaBanco adds a CtaBanco row and clears mCtaBancoNew. txtSufijoRecibos
                 ' keeps its text.
