@@ -231,33 +231,33 @@ Public Class frmFraConfig
 
     Private Sub btnGuardar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGuardar.Click
 
-        Dim objFileWrite As New System.IO.FileStream(strArchivoConfigW, IO.FileMode.Create)
-        Dim objFileReader As New System.IO.BinaryWriter(objFileWrite)
-        Dim DateTime0, DateTime1 As Double
+        Dim objFileStream As New System.IO.FileStream(strArchivoConfigW, IO.FileMode.Create)
+        Dim objFileWriter As New System.IO.BinaryWriter(objFileStream)
+        Dim dblInicio, dblActual As Double
         Try
-            objFileReader.Write(txtCodigo.Text)
-            objFileReader.Write(txtBaseDatos.Text)
-            objFileReader.Write(txtUsuario.Text)
+            objFileWriter.Write(txtCodigo.Text)
+            objFileWriter.Write(txtBaseDatos.Text)
+            objFileWriter.Write(txtUsuario.Text)
             If chkGuardarContraseña.CheckState = CheckState.Checked Then
                 If txtContraseña.Text.Trim = "" Then
-                    objFileReader.Write("XXXX")
+                    objFileWriter.Write("XXXX")
                 Else
-                    objFileReader.Write(txtContraseña.Text)
+                    objFileWriter.Write(txtContraseña.Text)
                 End If
             Else
-                objFileReader.Write("XXXX")
+                objFileWriter.Write("XXXX")
             End If
         Catch ex As Exception
         End Try
-        objFileReader.Close()
-        objFileWrite.Close()
+        objFileWriter.Close()
+        objFileStream.Close()
 
         frmFraMensaje.lblMensaje.Text = "Datos Guardados"
         frmFraMensaje.Show()
-        DateTime0 = Int(DateAndTime.Timer)
+        dblInicio = Int(DateAndTime.Timer)
         Do
-            DateTime1 = DateAndTime.Timer
-        Loop Until DateTime1 - DateTime0 >= 1
+            dblActual = DateAndTime.Timer
+        Loop Until dblActual - dblInicio >= 1
 
         frmFraMensaje.Close()
     End Sub

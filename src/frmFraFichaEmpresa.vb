@@ -483,9 +483,8 @@ Public Class frmFraFichaEmpresa
 
     End Sub
     Private Sub ToolStrip2_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStrip2.ItemClicked
-        Dim strItem As String = e.ClickedItem.Text
 
-        Select Case strItem
+        Select Case e.ClickedItem.Text
             Case "Nuevo"
                 ' GuardarCtaBanco adds a CtaBanco row and clears mCtaBancoNew. txtSufijoRecibos
                 ' keeps its text.
@@ -617,8 +616,8 @@ Public Class frmFraFichaEmpresa
 
     Private Sub txtRet_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRet.KeyPress
         Dim ctl As TextBox
-        Dim numAux1 As String = "1234567890.,-" & Convert.ToChar(Keys.Back)
-        Dim espacio As Integer
+        Dim strValidChars As String = "1234567890.,-" & Convert.ToChar(Keys.Back)
+        Dim pos As Integer
         ctl = sender
         mFichaChange = True
 
@@ -640,7 +639,7 @@ Public Class frmFraFichaEmpresa
             '   Si el caracter pulsado no es un número (o '.', ',', '-' o <-) entonces
             '   se descarta el caracter pulsado.
             '--------------------------------------------------------------------
-            If numAux1.Contains(e.KeyChar) = False Then
+            If strValidChars.Contains(e.KeyChar) = False Then
 
                 e.Handled = True
 
@@ -658,11 +657,11 @@ Public Class frmFraFichaEmpresa
                             '-------------------------------------------------
                             e.KeyChar = ","
 
-                            espacio = ctl.Text.IndexOf(e.KeyChar)
+                            pos = ctl.Text.IndexOf(e.KeyChar)
 
-                            If espacio >= 0 Then
+                            If pos >= 0 Then
                                 ctl.SelectionLength = 0
-                                ctl.SelectionStart = espacio + 1
+                                ctl.SelectionStart = pos + 1
                                 e.Handled = True
                             End If
 
