@@ -876,15 +876,15 @@ salir:
 
     Private Sub txtNumAlb_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtNumAlb.KeyPress
         mFichaChange = True
-        If e.KeyChar <> Convert.ToChar(8) And "1234567890".IndexOf(e.KeyChar) = -1 Then e.Handled = True
+        If e.KeyChar <> Convert.ToChar(Keys.Back) And "1234567890".IndexOf(e.KeyChar) = -1 Then e.Handled = True
     End Sub
 
     Private Sub txtFechaAlb_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAlb.KeyPress
         mFichaChange = True
-        If e.KeyChar = Convert.ToChar(13) Then
+        If e.KeyChar = Convert.ToChar(Keys.Enter) Then
             txtFechaAlb.Text = ValCDate(txtFechaAlb.Text, "e", Now.Date)
             e.Handled = True
-        ElseIf e.KeyChar <> Convert.ToChar(8) And "1234567890/".IndexOf(e.KeyChar) = -1 Then
+        ElseIf e.KeyChar <> Convert.ToChar(Keys.Back) And "1234567890/".IndexOf(e.KeyChar) = -1 Then
             e.Handled = True
         End If
     End Sub
