@@ -401,7 +401,7 @@ Public Class frmFraFacturarAlbaranes
                 mFP_id = row.Item("FP_Id")
                 frmFraMensaje.lblMensaje.Text = "Facturando el Albaran numero : " & mNumAlb.ToString & vbCrLf & vbCrLf & "¡Espere por favor!"
                 If Not FacturarAlbaran(mNumAlb, NumFactura, cmbTipoFecha.SelectedIndex, txtFechaFra.Text, False, chkInsCampañas.Checked, True, True) Then
-                    MsgBox("No se ha podido Facturar el Albaran  " & mNumAlb.ToString, 0, "")
+                    MsgBox("No se ha podido Facturar el Albaran  " & mNumAlb.ToString, MsgBoxStyle.OkOnly, "")
                     Exit For
                 Else
                     FacturadoAlgo = True
@@ -486,7 +486,7 @@ Public Class frmFraFacturarAlbaranes
         ' This message appears only when no row was marked, even if other notes were invoiced or
         ' failed.
         If Not Marcado Then
-            MsgBox("No hay Albaranes seleccionados" & vbCrLf & vbCrLf & "Debe marcar la casilla Sel de los Albaranes que desee Facturar", 0, "")
+            MsgBox("No hay Albaranes seleccionados" & vbCrLf & vbCrLf & "Debe marcar la casilla Sel de los Albaranes que desee Facturar", MsgBoxStyle.OkOnly, "")
         End If
     End Sub
 
@@ -614,7 +614,7 @@ Public Class frmFraFacturarAlbaranes
                 Next
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "")
         End Try
 
     End Sub
