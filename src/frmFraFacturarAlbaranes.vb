@@ -373,7 +373,7 @@ Public Class frmFraFacturarAlbaranes
         Dim Marcado As Boolean = False
         Dim NumFactura As Long
 
-        Dim FactMsg As String
+        Dim strSQL As String
         Dim FacturadoAlgo As Boolean = False
 
         ' When no starting number is given, 0 is passed to FacturarAlbaran.
@@ -417,13 +417,13 @@ Public Class frmFraFacturarAlbaranes
                         dsBase.Tables("Facturas").Rows.Clear()
                     Catch ex As Exception
                     End Try
-                    FactMsg = "SELECT Facturas.Fra_Id,Facturas.Numero,Facturas.Fecha,Clientes.Cuenta,Facturas.Importe"
-                    FactMsg = FactMsg & " FROM Facturas INNER JOIN Clientes"
-                    FactMsg = FactMsg & " ON Facturas.Cl_Id = Clientes.Cl_Id"
-                    FactMsg = FactMsg & " WHERE Facturas.Numero = " & NumFactura.ToString
-                    FactMsg = FactMsg & " ORDER BY Facturas.Numero"
+                    strSQL = "SELECT Facturas.Fra_Id,Facturas.Numero,Facturas.Fecha,Clientes.Cuenta,Facturas.Importe"
+                    strSQL = strSQL & " FROM Facturas INNER JOIN Clientes"
+                    strSQL = strSQL & " ON Facturas.Cl_Id = Clientes.Cl_Id"
+                    strSQL = strSQL & " WHERE Facturas.Numero = " & NumFactura.ToString
+                    strSQL = strSQL & " ORDER BY Facturas.Numero"
 
-                    daFacturas = New MySqlDataAdapter(FactMsg, myConn)
+                    daFacturas = New MySqlDataAdapter(strSQL, myConn)
 
                     daFacturas.Fill(dsBase, "Facturas")
 
