@@ -490,7 +490,7 @@ Public Class frmFraFacturarAlbaranes
         End If
     End Sub
 
-    Private Sub btnMostrar_Click(ByVal sender As System.Object, ByVal ex As System.EventArgs) Handles btnMostrar.Click
+    Private Sub btnMostrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMostrar.Click
         Dim mUltimo As Boolean = False
         dgvFacturas.Rows.Clear()
         Try
@@ -569,8 +569,8 @@ Public Class frmFraFacturarAlbaranes
             ' filter and ordering.
             daAlbaranes.SelectCommand.CommandText = strQry
             daAlbaranes.Fill(dsBase, "Albaranes")
-        Catch ex1 As Exception
-            MsgBox(ex1.Message)
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
         Me.Cursor = Cursors.Default
@@ -699,7 +699,7 @@ Public Class frmFraFacturarAlbaranes
     ''' <summary>
     ''' Update sends only rows whose Sel changed, one UPDATE per row through cmdUpdate.
     ''' </summary>
-    Private Sub btnGuardarList_Click(ByVal sender As System.Object, ByVal ex As System.EventArgs) Handles btnGuardarList.Click
+    Private Sub btnGuardarList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGuardarList.Click
 
         Me.Cursor = Cursors.WaitCursor
         daAlbaranes.Update(dsBase, "Albaranes")
