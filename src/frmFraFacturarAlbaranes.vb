@@ -373,7 +373,7 @@ Public Class frmFraFacturarAlbaranes
         Dim Marcado As Boolean = False
         Dim NumFactura As Long
 
-        Dim FactMsg As String
+        Dim strSQL As String
         Dim FacturadoAlgo As Boolean = False
 
         ' When no starting number is given, 0 is passed to FacturarAlbaran.
@@ -401,7 +401,7 @@ Public Class frmFraFacturarAlbaranes
                 mFP_id = row.Item("FP_Id")
                 frmFraMensaje.lblMensaje.Text = "Facturando el Albaran numero : " & mNumAlb.ToString & vbCrLf & vbCrLf & "¡Espere por favor!"
                 If Not FacturarAlbaran(mNumAlb, NumFactura, cmbTipoFecha.SelectedIndex, txtFechaFra.Text, False, chkInsCampañas.Checked, True, True) Then
-                    MsgBox("No se ha podido Facturar el Albaran  " & mNumAlb.ToString, 0, "")
+                    MsgBox("No se ha podido Facturar el Albaran  " & mNumAlb.ToString, MsgBoxStyle.OkOnly, "")
                     Exit For
                 Else
                     FacturadoAlgo = True
@@ -417,13 +417,13 @@ Public Class frmFraFacturarAlbaranes
                         dsBase.Tables("Facturas").Rows.Clear()
                     Catch ex As Exception
                     End Try
-                    FactMsg = "SELECT Facturas.Fra_Id,Facturas.Numero,Facturas.Fecha,Clientes.Cuenta,Facturas.Importe"
-                    FactMsg = FactMsg & " FROM Facturas INNER JOIN Clientes"
-                    FactMsg = FactMsg & " ON Facturas.Cl_Id = Clientes.Cl_Id"
-                    FactMsg = FactMsg & " WHERE Facturas.Numero = " & NumFactura.ToString
-                    FactMsg = FactMsg & " ORDER BY Facturas.Numero"
+                    strSQL = "SELECT Facturas.Fra_Id,Facturas.Numero,Facturas.Fecha,Clientes.Cuenta,Facturas.Importe"
+                    strSQL = strSQL & " FROM Facturas INNER JOIN Clientes"
+                    strSQL = strSQL & " ON Facturas.Cl_Id = Clientes.Cl_Id"
+                    strSQL = strSQL & " WHERE Facturas.Numero = " & NumFactura.ToString
+                    strSQL = strSQL & " ORDER BY Facturas.Numero"
 
-                    daFacturas = New MySqlDataAdapter(FactMsg, myConn)
+                    daFacturas = New MySqlDataAdapter(strSQL, myConn)
 
                     daFacturas.Fill(dsBase, "Facturas")
 
@@ -486,11 +486,11 @@ Public Class frmFraFacturarAlbaranes
         ' This message appears only when no row was marked, even if other notes were invoiced or
         ' failed.
         If Not Marcado Then
-            MsgBox("No hay Albaranes seleccionados" & vbCrLf & vbCrLf & "Debe marcar la casilla Sel de los Albaranes que desee Facturar", 0, "")
+            MsgBox("No hay Albaranes seleccionados" & vbCrLf & vbCrLf & "Debe marcar la casilla Sel de los Albaranes que desee Facturar", MsgBoxStyle.OkOnly, "")
         End If
     End Sub
 
-    Private Sub btnMostrar_Click(ByVal sender As System.Object, ByVal ex As System.EventArgs) Handles btnMostrar.Click
+    Private Sub btnMostrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMostrar.Click
         Dim mUltimo As Boolean = False
         dgvFacturas.Rows.Clear()
         Try
@@ -569,8 +569,8 @@ Public Class frmFraFacturarAlbaranes
             ' filter and ordering.
             daAlbaranes.SelectCommand.CommandText = strQry
             daAlbaranes.Fill(dsBase, "Albaranes")
-        Catch ex1 As Exception
-            MsgBox(ex1.Message)
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
         Me.Cursor = Cursors.Default
@@ -614,7 +614,7 @@ Public Class frmFraFacturarAlbaranes
                 Next
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "")
         End Try
 
     End Sub
@@ -699,7 +699,7 @@ Public Class frmFraFacturarAlbaranes
     ''' <summary>
     ''' Update sends only rows whose Sel changed, one UPDATE per row through cmdUpdate.
     ''' </summary>
-    Private Sub btnGuardarList_Click(ByVal sender As System.Object, ByVal ex As System.EventArgs) Handles btnGuardarList.Click
+    Private Sub btnGuardarList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGuardarList.Click
 
         Me.Cursor = Cursors.WaitCursor
         daAlbaranes.Update(dsBase, "Albaranes")
