@@ -476,7 +476,7 @@ Public Class frmFraFichaCoIng
         If aText.SelectedText.Length > 0 Then
             ' Space over a selection, such as the whole text after GotFocus, moves the caret to
             ' the end instead of replacing the text. Other keys replace the selection as usual.
-            If e.KeyChar = Convert.ToChar(32) Then
+            If e.KeyChar = Convert.ToChar(Keys.Space) Then
                 aText.SelectionLength = 0
                 aText.SelectionStart = aText.TextLength
                 e.Handled = True

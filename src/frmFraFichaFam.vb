@@ -414,7 +414,7 @@ Public Class frmFraFichaFam
 
         If e.KeyChar = Convert.ToChar(Keys.Back) Then Exit Sub
         'Espacio sobre el texto seleccionado: lleva el cursor al final
-        If aText.SelectedText.Length > 0 And e.KeyChar = Convert.ToChar(32) Then
+        If aText.SelectedText.Length > 0 And e.KeyChar = Convert.ToChar(Keys.Space) Then
             aText.SelectionLength = 0
             aText.SelectionStart = aText.TextLength
             e.Handled = True
