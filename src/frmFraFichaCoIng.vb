@@ -454,10 +454,7 @@ Public Class frmFraFichaCoIng
 #Region " TextBox "
 
     Private Sub txtNombre_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNombre.GotFocus
-        Dim aText As TextBox
-
-        aText = CType(sender, TextBox)
-        aText.SelectAll()
+        CType(sender, TextBox).SelectAll()
     End Sub
 
     Private Sub txtNombre_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtNombre.KeyDown
