@@ -454,10 +454,7 @@ Public Class frmFraFichaCoIng
 #Region " TextBox "
 
     Private Sub txtNombre_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNombre.GotFocus
-        Dim aText As TextBox
-
-        aText = CType(sender, TextBox)
-        aText.SelectAll()
+        CType(sender, TextBox).SelectAll()
     End Sub
 
     Private Sub txtNombre_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtNombre.KeyDown
@@ -476,7 +473,7 @@ Public Class frmFraFichaCoIng
         If aText.SelectedText.Length > 0 Then
             ' Space over a selection, such as the whole text after GotFocus, moves the caret to
             ' the end instead of replacing the text. Other keys replace the selection as usual.
-            If e.KeyChar = Convert.ToChar(32) Then
+            If e.KeyChar = Convert.ToChar(Keys.Space) Then
                 aText.SelectionLength = 0
                 aText.SelectionStart = aText.TextLength
                 e.Handled = True
