@@ -490,7 +490,7 @@ Public Class frmFraFichaCoIng
 
 
     Private Sub txtFind_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFind.KeyPress
-        Dim mstr As String
+        Dim strFiltro As String
 
         ' Escape closes the panel and leaves the current filter unchanged.
         If e.KeyChar = Convert.ToChar(Keys.Escape) Then
@@ -501,32 +501,32 @@ Public Class frmFraFichaCoIng
 
         If e.KeyChar = Convert.ToChar(Keys.Enter) Then
             Try
-                mstr = dgvList.Columns(mColumFiltro).Name
-                If dsBase.Tables(0).Columns(mstr).DataType = GetType(System.String) Then
+                strFiltro = dgvList.Columns(mColumFiltro).Name
+                If dsBase.Tables(0).Columns(strFiltro).DataType = GetType(System.String) Then
                     If txtFind.Text = "" Then
-                        mstr = ""
+                        strFiltro = ""
                     Else
                         ' In a string column, the text becomes a contains-match, and single quotes
                         ' are doubled. For example, "ana" gives Nombre like '*ana*'.
-                        mstr = mstr & " like '*" & txtFind.Text.Replace("'", "''") & "*'"
+                        strFiltro = strFiltro & " like '*" & txtFind.Text.Replace("'", "''") & "*'"
                     End If
                 Else
                     If txtFind.Text = "" Then
-                        mstr = ""
+                        strFiltro = ""
                     Else
                         ' In other columns, text without an operator becomes an equality. Text
                         ' with =, < or > is appended as typed, so "> 5" gives CoIng_Id > 5. Empty
                         ' text clears the filter.
                         If txtFind.Text.IndexOf("=") = -1 And txtFind.Text.IndexOf("<") = -1 And txtFind.Text.IndexOf(">") = -1 Then
-                            mstr = mstr & " = " & txtFind.Text
+                            strFiltro = strFiltro & " = " & txtFind.Text
                         Else
-                            mstr = mstr & " " & txtFind.Text
+                            strFiltro = strFiltro & " " & txtFind.Text
                         End If
                     End If
                 End If
                 ' If the expression is rejected, the lines below are skipped and the panel stays
                 ' open.
-                dsBase.Tables(0).DefaultView.RowFilter = mstr
+                dsBase.Tables(0).DefaultView.RowFilter = strFiltro
                 e.Handled = True
                 pnlFind.Hide()
                 dgvList.Focus()

@@ -553,7 +553,7 @@ Public Class frmFraFichaProductos
 #Region " Panel txtFind "
 
     Private Sub txtFind_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFind.KeyPress
-        Dim mstr As String
+        Dim strFiltro As String
 
         If e.KeyChar = Convert.ToChar(Keys.Escape) Then
             e.Handled = True
@@ -563,17 +563,17 @@ Public Class frmFraFichaProductos
 
         If e.KeyChar = Convert.ToChar(Keys.Enter) Then
             Try
-                mstr = dgvList.Columns(mColumFiltro).Name
+                strFiltro = dgvList.Columns(mColumFiltro).Name
                 If txtFind.Text = "" Then
-                    mstr = ""
-                ElseIf dsBase.Tables(0).Columns(mstr).DataType = GetType(System.String) Then
-                    mstr = mstr & " like '*" & txtFind.Text.Replace("'", "''") & "*'"
+                    strFiltro = ""
+                ElseIf dsBase.Tables(0).Columns(strFiltro).DataType = GetType(System.String) Then
+                    strFiltro = strFiltro & " like '*" & txtFind.Text.Replace("'", "''") & "*'"
                 ElseIf txtFind.Text.IndexOf("=") = -1 And txtFind.Text.IndexOf("<") = -1 And txtFind.Text.IndexOf(">") = -1 Then
-                    mstr = mstr & " = " & txtFind.Text
+                    strFiltro = strFiltro & " = " & txtFind.Text
                 Else
-                    mstr = mstr & " " & txtFind.Text
+                    strFiltro = strFiltro & " " & txtFind.Text
                 End If
-                dsBase.Tables(0).DefaultView.RowFilter = mstr
+                dsBase.Tables(0).DefaultView.RowFilter = strFiltro
                 e.Handled = True
                 pnlFind.Hide()
                 dgvList.Focus()
