@@ -979,7 +979,7 @@ Public Class frmFraEmiFras
     End Sub
     '------------------------------------------------------------------
     Private Sub GenerarFacturaeXML()
-        Dim codTaxType As String
+        Dim strValor As String
         Dim codInvoiceDocumentType As String
         Dim codInvoiceClass As String
         Dim codLanguage As String
@@ -1010,49 +1010,49 @@ Public Class frmFraEmiFras
         xmlw.WriteStartElement("FileHeader")
         '-------------------------------------------------------------------------------
         '        <SchemaVersion>3.2.1</SchemaVersion>
-        codTaxType = "3.2.1"
+        strValor = "3.2.1"
         xmlw.WriteStartElement("SchemaVersion")
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'SchemaVersion
         '-------------------------------------------------------------------------------
         '        <Modality>I</Modality>
-        codTaxType = "I"
+        strValor = "I"
         xmlw.WriteStartElement("Modality")
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'Modality
         '-------------------------------------------------------------------------------
         '        <InvoiceIssuerType>EM</InvoiceIssuerType>
-        codTaxType = "EM"
+        strValor = "EM"
         xmlw.WriteStartElement("InvoiceIssuerType")
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'InvoiceIssuerType
         '-------------------------------------------------------------------------------
         '        <Batch>
         xmlw.WriteStartElement("Batch")
         '-------------------------------------------------------------------------------
         '            <BatchIdentifier>
-        codTaxType = regEmp.NIF & Format(mregFra.numero, "000000")
+        strValor = regEmp.NIF & Format(mregFra.numero, "000000")
         xmlw.WriteStartElement("BatchIdentifier")    '"BatchIdentifier"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'BatchIdentifier
         '-------------------------------------------------------------------------------
         '            <InvoicesCount>1</InvoicesCount>
-        codTaxType = "1"
+        strValor = "1"
         xmlw.WriteStartElement("InvoicesCount")    '"InvoicesCount"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'InvoicesCount
         '-------------------------------------------------------------------------------
         '            <TotalInvoicesAmount>
         xmlw.WriteStartElement("TotalInvoicesAmount")
         '-------------------------------------------------------------------------------
         '                <TotalAmount>200.00</TotalAmount>
-        codTaxType = Format(mregFra.Importe, "###0.00")
+        strValor = Format(mregFra.Importe, "###0.00")
         ' Format follows the current culture, so a Spanish locale writes a decimal comma. The
         ' replace turns 1234,50 into 1234.50. The masks have no group separator, so the decimal
         ' comma is the only one to replace.
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalAmount
         '------------------------------------------------------------------------------
         '            </TotalInvoicesAmount>
@@ -1062,10 +1062,10 @@ Public Class frmFraEmiFras
         xmlw.WriteStartElement("TotalOutstandingAmount")
         '------------------------------------------------------------------------------
         '                <TotalAmount>200.00</TotalAmount>
-        codTaxType = Format(mregFra.Importe, "###0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.Importe, "###0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalAmount
         '------------------------------------------------------------------------------
         '            </TotalOutstandingAmount>
@@ -1075,18 +1075,18 @@ Public Class frmFraEmiFras
         xmlw.WriteStartElement("TotalExecutableAmount")
         '------------------------------------------------------------------------------
         '                <TotalAmount>200.00</TotalAmount>
-        codTaxType = Format(mregFra.Importe, "###0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.Importe, "###0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalAmount
         '------------------------------------------------------------------------------
         '            </TotalExecutableAmount>
         xmlw.WriteEndElement()               'TotalExecutableAmount
         '-------------------------------------------------------------------------------
-        codTaxType = "EUR"
+        strValor = "EUR"
         xmlw.WriteStartElement("InvoiceCurrencyCode")
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()
         '-------------------------------------------------------------------------------
         '        </Batch>
@@ -1103,24 +1103,24 @@ Public Class frmFraEmiFras
         xmlw.WriteStartElement("TaxIdentification")
         '                   <PersonTypeCode>J</PersonTypeCode>
         If regEmp.EmpAsJuridica Then
-            codTaxType = "J"
+            strValor = "J"
         Else
-            codTaxType = "F"
+            strValor = "F"
         End If
         xmlw.WriteStartElement("PersonTypeCode")    '"PersonTypeCode"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'PersonTypeCode
         '-------------------------------------------------------------------------------
         '                   <ResidenceTypeCode>R</ResidenceTypeCode>
-        codTaxType = "R"
+        strValor = "R"
         xmlw.WriteStartElement("ResidenceTypeCode")    '"ResidenceTypeCode"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'ResidenceTypeCode
         '-------------------------------------------------------------------------------
         '                   <TaxIdentificationNumber>
-        codTaxType = regEmp.NIF
+        strValor = regEmp.NIF
         xmlw.WriteStartElement("TaxIdentificationNumber")    '"TaxIdentificationNumber"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TaxIdentificationNumber
         '------------------------------------------------------------------------------
         '                </TaxIdentification>
@@ -1131,15 +1131,15 @@ Public Class frmFraEmiFras
             xmlw.WriteStartElement("LegalEntity")
             '                   <CorporateName>
             '                    <TradeName>
-            codTaxType = regEmp.Cuenta
+            strValor = regEmp.Cuenta
             ' In the legal entity branch, CorporateName comes from Cuenta and TradeName from
             ' Apellido1. Each branch closes its own element and also SellerParty itself.
             xmlw.WriteStartElement("CorporateName")    '"CorporateName"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'CorporateName
-            codTaxType = regEmp.Apellido1
+            strValor = regEmp.Apellido1
             xmlw.WriteStartElement("TradeName")    '"TradeName"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'TradeName
             '-------------------------------------------------------------------------------
             '                    <AddressInSpain>
@@ -1150,25 +1150,25 @@ Public Class frmFraEmiFras
             '                        <Town>FromTown</Town>
             '                        <Province>FromProvince</Province>
             '                        <CountryCode>ESP</CountryCode>
-            codTaxType = regEmp.Direccion
+            strValor = regEmp.Direccion
             xmlw.WriteStartElement("Address")    '"Address"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Address
-            codTaxType = regEmp.CodPostal
+            strValor = regEmp.CodPostal
             xmlw.WriteStartElement("PostCode")    '"PostCode"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'PostCode
-            codTaxType = regEmp.Poblacion
+            strValor = regEmp.Poblacion
             xmlw.WriteStartElement("Town")    '"Town"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Town
-            codTaxType = regEmp.Provincia
+            strValor = regEmp.Provincia
             xmlw.WriteStartElement("Province")    '"Province"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Province
-            codTaxType = "ESP"
+            strValor = "ESP"
             xmlw.WriteStartElement("CountryCode")    '"CountryCode"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'CountryCode
             '-------------------------------------------------------------------------------
             '                    </AddressInSpain>
@@ -1186,19 +1186,19 @@ Public Class frmFraEmiFras
             '                   <Name>
             '                    <FirstSurname>
             '                    <SecondSurname>
-            codTaxType = regEmp.Nombre
+            strValor = regEmp.Nombre
             ' For an individual, Nombre, Apellido1 and Apellido2 map to Name, FirstSurname and
             ' SecondSurname.
             xmlw.WriteStartElement("Name")    '"Name"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Name
-            codTaxType = regEmp.Apellido1
+            strValor = regEmp.Apellido1
             xmlw.WriteStartElement("FirstSurname")    '"FirstSurname"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'FirstSurname
-            codTaxType = regEmp.Apellido2
+            strValor = regEmp.Apellido2
             xmlw.WriteStartElement("SecondSurname")    '"SecondSurname"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'SecondSurname
             '-------------------------------------------------------------------------------
             '                    <AddressInSpain>
@@ -1209,25 +1209,25 @@ Public Class frmFraEmiFras
             '                        <Town>FromTown</Town>
             '                        <Province>FromProvince</Province>
             '                        <CountryCode>ESP</CountryCode>
-            codTaxType = regEmp.Direccion
+            strValor = regEmp.Direccion
             xmlw.WriteStartElement("Address")    '"Address"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Address
-            codTaxType = regEmp.CodPostal
+            strValor = regEmp.CodPostal
             xmlw.WriteStartElement("PostCode")    '"PostCode"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'PostCode
-            codTaxType = regEmp.Poblacion
+            strValor = regEmp.Poblacion
             xmlw.WriteStartElement("Town")    '"Town"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Town
-            codTaxType = regEmp.Provincia
+            strValor = regEmp.Provincia
             xmlw.WriteStartElement("Province")    '"Province"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Province
-            codTaxType = "ESP"
+            strValor = "ESP"
             xmlw.WriteStartElement("CountryCode")    '"CountryCode"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'CountryCode
             '-------------------------------------------------------------------------------
             '                    </AddressInSpain>
@@ -1248,24 +1248,24 @@ Public Class frmFraEmiFras
         xmlw.WriteStartElement("TaxIdentification")
         '       <PersonTypeCode>J</PersonTypeCode>
         If mregCli.CliAsJuridica Then
-            codTaxType = "J"
+            strValor = "J"
         Else
-            codTaxType = "F"
+            strValor = "F"
         End If
         xmlw.WriteStartElement("PersonTypeCode")    ' "PersonTypeCode"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'PersonTypeCode
 
         '       <ResidenceTypeCode>R</ResidenceTypeCode>
-        codTaxType = "R"
+        strValor = "R"
         xmlw.WriteStartElement("ResidenceTypeCode")    'ResidenceTypeCode
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'ResidenceTypeCode
 
         '       <TaxIdentificationNumber>
-        codTaxType = mregCli.NIF
+        strValor = mregCli.NIF
         xmlw.WriteStartElement("TaxIdentificationNumber")    '"TaxIdentificationNumber"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TaxIdentificationNumber
 
         '   </TaxIdentification>
@@ -1275,16 +1275,16 @@ Public Class frmFraEmiFras
             xmlw.WriteStartElement("LegalEntity")
             '       <CorporateName>CorporateName</CorporateName>
             '        <TradeName>TradeName</TradeName>
-            codTaxType = mregCli.Cuenta
+            strValor = mregCli.Cuenta
             ' The buyer's CorporateName comes from Cuenta and TradeName from Apellido1, as for the
             ' seller.
             xmlw.WriteStartElement("CorporateName")    '"CorporateName"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'CorporateName
 
-            codTaxType = mregCli.Apellido1
+            strValor = mregCli.Apellido1
             xmlw.WriteStartElement("TradeName")    '"TradeName"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'TradeName
             '-------------------------------------------------------------------------------
             '                    <AddressInSpain>
@@ -1296,25 +1296,25 @@ Public Class frmFraEmiFras
             '           <Province>Province</Province>
             '           <CountryCode>ESP</CountryCode>
             '       </AddressInSpain>
-            codTaxType = mregCli.Direccion
+            strValor = mregCli.Direccion
             xmlw.WriteStartElement("Address")    '"Address"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Address
-            codTaxType = mregCli.CodPostal
+            strValor = mregCli.CodPostal
             xmlw.WriteStartElement("PostCode")    '"PostCode"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'PostCode
-            codTaxType = mregCli.Poblacion
+            strValor = mregCli.Poblacion
             xmlw.WriteStartElement("Town")    '"Town"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Town
-            codTaxType = mregCli.Provincia
+            strValor = mregCli.Provincia
             xmlw.WriteStartElement("Province")    '"Province"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Province
-            codTaxType = "ESP"
+            strValor = "ESP"
             xmlw.WriteStartElement("CountryCode")    '"CountryCode"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'CountryCode
             '    </AddressInSpain>
             xmlw.WriteEndElement()               'AddressInSpain
@@ -1329,17 +1329,17 @@ Public Class frmFraEmiFras
             '       <Name>Name</Name>
             '        <FirstSurname>FirstSurname</FirstSurname>
             '        <SecondSurname>SecondSurname</SecondSurname>
-            codTaxType = mregCli.Nombre
+            strValor = mregCli.Nombre
             xmlw.WriteStartElement("Name")    '"Name"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Name
-            codTaxType = mregCli.Apellido1
+            strValor = mregCli.Apellido1
             xmlw.WriteStartElement("FirstSurname")    '"FirstSurname"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'FirstSurname
-            codTaxType = mregCli.Apellido2
+            strValor = mregCli.Apellido2
             xmlw.WriteStartElement("SecondSurname")    '"SecondSurname"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'SecondSurname
             '-------------------------------------------------------------------------------
             '        <AddressInSpain>
@@ -1351,29 +1351,29 @@ Public Class frmFraEmiFras
             '            <Town>Town</Town>
             '            <Province>Province</Province>
             '            <CountryCode>ESP</CountryCode>
-            codTaxType = mregCli.Direccion
+            strValor = mregCli.Direccion
             xmlw.WriteStartElement("Address")    '"Address"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Address
 
-            codTaxType = mregCli.CodPostal
+            strValor = mregCli.CodPostal
             xmlw.WriteStartElement("PostCode")    '"PostCode"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'PostCode
 
-            codTaxType = mregCli.Poblacion
+            strValor = mregCli.Poblacion
             xmlw.WriteStartElement("Town")        '"Town"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Town
 
-            codTaxType = mregCli.Provincia
+            strValor = mregCli.Provincia
             xmlw.WriteStartElement("Province")    '"Province"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'Province
 
-            codTaxType = "ESP"
+            strValor = "ESP"
             xmlw.WriteStartElement("CountryCode")    '"CountryCode"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'CountryCode
 
             '   </AddressInSpain>
@@ -1398,9 +1398,9 @@ Public Class frmFraEmiFras
         xmlw.WriteStartElement("InvoiceHeader")
 
         '          <InvoiceNumber>00001</InvoiceNumber>
-        codTaxType = mregFra.numero
+        strValor = mregFra.numero
         xmlw.WriteStartElement("InvoiceNumber")    '"InvoiceNumber"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'InvoiceNumber
 
         ' <InvoiceDocumentType>FC</InvoiceDocumentType>
@@ -1421,21 +1421,21 @@ Public Class frmFraEmiFras
         xmlw.WriteStartElement("InvoiceIssueData")
 
         '          <IssueDate>2010-02-13</IssueDate>
-        codTaxType = Format(mregFra.fecha, "yyyy-MM-dd")
+        strValor = Format(mregFra.fecha, "yyyy-MM-dd")
         xmlw.WriteStartElement("IssueDate")    '"IssueDate"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'IssueDate
 
         ' <InvoiceCurrencyCode>EUR</InvoiceCurrencyCode>
-        codTaxType = "EUR"
+        strValor = "EUR"
         xmlw.WriteStartElement("InvoiceCurrencyCode")
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()
 
         '   <TaxCurrencyCode>EUR</TaxCurrencyCode>
-        codTaxType = "EUR"
+        strValor = "EUR"
         xmlw.WriteStartElement("TaxCurrencyCode")
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()
 
         '   <LanguageName>es</LanguageName>
@@ -1456,52 +1456,52 @@ Public Class frmFraEmiFras
                 '           <Tax>
                 xmlw.WriteStartElement("Tax")
                 '               <TaxTypeCode>01</TaxTypeCode>
-                codTaxType = "01"
+                strValor = "01"
                 xmlw.WriteStartElement("TaxTypeCode")    '"TaxTypeCode"
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()               'TaxTypeCode
                 '-------------------------------------------------------------------------------
-                codTaxType = Format(LIva(i).Iva, "##0.00")
-                codTaxType = codTaxType.Replace(",", ".")
+                strValor = Format(LIva(i).Iva, "##0.00")
+                strValor = strValor.Replace(",", ".")
                 xmlw.WriteStartElement("TaxRate")    '"TaxRate"
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()               'TaxRate
                 '               <TaxableBase>
                 xmlw.WriteStartElement("TaxableBase")
                 '                   <TotalAmount>100.00</TotalAmount>
-                codTaxType = Format(LIva(i).base, "###0.00")
-                codTaxType = codTaxType.Replace(",", ".")
+                strValor = Format(LIva(i).base, "###0.00")
+                strValor = strValor.Replace(",", ".")
                 xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()               'TotalAmount
                 '               </TaxableBase>
                 xmlw.WriteEndElement()               'TaxableBase
                 '               <TaxAmount>
                 xmlw.WriteStartElement("TaxAmount")
                 '                   <TotalAmount>21.00</TotalAmount>
-                codTaxType = Format(LIva(i).civa, "###0.00")
-                codTaxType = codTaxType.Replace(",", ".")
+                strValor = Format(LIva(i).civa, "###0.00")
+                strValor = strValor.Replace(",", ".")
                 xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()               'TotalAmount
                 '               </TaxAmount>
                 xmlw.WriteEndElement()               'TaxAmount
                 '               EquivalenceSurcharge
                 If LIva(i).crec = 0 Then
-                    codTaxType = "0.00"
+                    strValor = "0.00"
                 Else
-                    codTaxType = Format(LIva(i).Rec, "##0.00")
+                    strValor = Format(LIva(i).Rec, "##0.00")
                 End If
-                codTaxType = codTaxType.Replace(",", ".")
+                strValor = strValor.Replace(",", ".")
                 xmlw.WriteStartElement("EquivalenceSurcharge")    '"EquivalenceSurcharge"
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()               'EquivalenceSurcharge
                 '               EquivalenceSurchargeAmount
                 xmlw.WriteStartElement("EquivalenceSurchargeAmount")
-                codTaxType = Format(LIva(i).crec, "###0.00")
-                codTaxType = codTaxType.Replace(",", ".")
+                strValor = Format(LIva(i).crec, "###0.00")
+                strValor = strValor.Replace(",", ".")
                 xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()               'TotalAmount
                 xmlw.WriteEndElement()               'EquivalenceSurchargeAmount
                 '           </Tax>
@@ -1517,33 +1517,33 @@ Public Class frmFraEmiFras
         '           <Tax>
         xmlw.WriteStartElement("Tax")
         '               <TaxTypeCode>04</TaxTypeCode>
-        codTaxType = "04"
+        strValor = "04"
         xmlw.WriteStartElement("TaxTypeCode")    '"TaxTypeCode"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TaxTypeCode
         '-------------------------------------------------------------------------------
-        codTaxType = Format(mregFra.Ret, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.Ret, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TaxRate")    '"TaxRate"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TaxRate
         '               <TaxableBase>
         xmlw.WriteStartElement("TaxableBase")
         '                   <TotalAmount>100.00</TotalAmount>
-        codTaxType = Format(mregFra.base, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.base, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalAmount
         '               </TaxableBase>
         xmlw.WriteEndElement()               'TaxableBase
         '               <TaxAmount>
         xmlw.WriteStartElement("TaxAmount")
         '                   <TotalAmount>21.00</TotalAmount>
-        codTaxType = Format(mregFra.ImpRet, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.ImpRet, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalAmount
 
         '               </TaxAmount>
@@ -1557,56 +1557,56 @@ Public Class frmFraEmiFras
         '       <InvoiceTotals>
         xmlw.WriteStartElement("InvoiceTotals")
         '          <TotalGrossAmount>100.00</TotalGrossAmount>
-        codTaxType = Format(mregFra.base, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.base, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalGrossAmount")
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()
         '          <TotalGeneralDiscounts>0.00</TotalGeneralDiscounts>
-        codTaxType = "0.00"
+        strValor = "0.00"
         xmlw.WriteStartElement("TotalGeneralDiscounts")    '"TotalGeneralDiscounts"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalGeneralDiscounts
         '          <TotalGeneralSurcharges>0.00</TotalGeneralSurcharges>
-        codTaxType = "0.00"
+        strValor = "0.00"
         xmlw.WriteStartElement("TotalGeneralSurcharges")    '"TotalGeneralSurcharges"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalGeneralSurcharges
         '          <TotalGrossAmountBeforeTaxes>100.00</TotalGrossAmountBeforeTaxes>
-        codTaxType = Format(mregFra.base, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.base, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalGrossAmountBeforeTaxes")    '"TotalGrossAmountBeforeTaxes"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalGrossAmountBeforeTaxes
         '          <TotalTaxOutputs>21.00</TotalTaxOutputs>
-        codTaxType = Format(mregFra.CuotaIVA, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.CuotaIVA, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalTaxOutputs")    '"TotalTaxOutputs"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalTaxOutputs
         '          <TotalTaxesWithheld>5.00</TotalTaxesWithheld>
-        codTaxType = Format(mregFra.ImpRet, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.ImpRet, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalTaxesWithheld")    '"TotalTaxesWithheld"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalTaxesWithheld
         '          <InvoiceTotal>116.00</InvoiceTotal>
-        codTaxType = Format(mregFra.Importe, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.Importe, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("InvoiceTotal")    ' "InvoiceTotal"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'InvoiceTotal
         '          <TotalOutstandingAmount>116.00</TotalOutstandingAmount>
-        codTaxType = Format(mregFra.Importe, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.Importe, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalOutstandingAmount")    '"TotalOutstandingAmount"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalOutstandingAmount
         '          <TotalExecutableAmount>116.00</TotalExecutableAmount>
-        codTaxType = Format(mregFra.Importe, "##0.00")
-        codTaxType = codTaxType.Replace(",", ".")
+        strValor = Format(mregFra.Importe, "##0.00")
+        strValor = strValor.Replace(",", ".")
         xmlw.WriteStartElement("TotalExecutableAmount")    ' "TotalExecutableAmount"
-        xmlw.WriteString(codTaxType)
+        xmlw.WriteString(strValor)
         xmlw.WriteEndElement()               'TotalExecutableAmount
         '       </InvoiceTotals>
         xmlw.WriteEndElement()               'InvoiceTotals
@@ -1651,20 +1651,20 @@ Public Class frmFraEmiFras
             '-------------------------------------------------------------------
             uQuantity = ValCDbl(myRow("Unidades"))
             '                <Quantity>1.00</Quantity>
-            codTaxType = Format(uQuantity, "###0.00")
-            codTaxType = codTaxType.Replace(",", ".")
+            strValor = Format(uQuantity, "###0.00")
+            strValor = strValor.Replace(",", ".")
             xmlw.WriteStartElement("Quantity")
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()      'Quantity
             '-------------------------------------------------------------------
             'Unitary Price (may contain up to eight decimals). Not including VAT.
             '-------------------------------------------------------------------
             uUnitPriceWt = ValCDbl(myRow("Precio"))
             '                <UnitPriceWithoutTax>100.00</UnitPriceWithoutTax>
-            codTaxType = Format(uUnitPriceWt, "###0.00")
-            codTaxType = codTaxType.Replace(",", ".")
+            strValor = Format(uUnitPriceWt, "###0.00")
+            strValor = strValor.Replace(",", ".")
             xmlw.WriteStartElement("UnitPriceWithoutTax")
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()      'UnitPriceWithoutTax
             '-------------------------------------------------------------------
             'Total Cost of this Item (Quantity * UnitPrice).
@@ -1672,10 +1672,10 @@ Public Class frmFraEmiFras
             uTotalCost = uQuantity * uUnitPriceWt
             uTotalCost = FormatNum(uTotalCost, 2, True)
             '                <TotalCost>100.00</TotalCost>
-            codTaxType = Format(uTotalCost, "###0.00")
-            codTaxType = codTaxType.Replace(",", ".")
+            strValor = Format(uTotalCost, "###0.00")
+            strValor = strValor.Replace(",", ".")
             xmlw.WriteStartElement("TotalCost")    '"TotalCost"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()      'TotalCost
             '-------------------------------------------------------------------
             'Discount Applied to the Gross Amount.
@@ -1688,18 +1688,18 @@ Public Class frmFraEmiFras
                 '                   <Discount>
                 xmlw.WriteStartElement("Discount")
                 'Reason for Discount. Description.
-                codTaxType = "Descuento"
+                strValor = "Descuento"
                 '                       <DiscountReason>
                 xmlw.WriteStartElement("DiscountReason")
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()
                 'Discount Rate.
                 '-------------------------------------------------------------------
-                codTaxType = Format(uDiscountRate, "###0.00")
-                codTaxType = codTaxType.Replace(",", ".")
+                strValor = Format(uDiscountRate, "###0.00")
+                strValor = strValor.Replace(",", ".")
                 '                       <DiscountRate>0.00</DiscountRate>
                 xmlw.WriteStartElement("DiscountRate")
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()      'DiscountRate
                 '-------------------------------------------------------------------
                 'Discount Amount.
@@ -1707,10 +1707,10 @@ Public Class frmFraEmiFras
                 uDiscountAmount = uTotalCost * uDiscountRate / 100
                 uDiscountAmount = FormatNum(uDiscountAmount, 2, True)
                 '                       <DiscountAmount>0.00</DiscountAmount>
-                codTaxType = Format(uDiscountAmount, "###0.00")
-                codTaxType = codTaxType.Replace(",", ".")
+                strValor = Format(uDiscountAmount, "###0.00")
+                strValor = strValor.Replace(",", ".")
                 xmlw.WriteStartElement("DiscountAmount")
-                xmlw.WriteString(codTaxType)
+                xmlw.WriteString(strValor)
                 xmlw.WriteEndElement()      'DiscountAmount
                 '                   </Discount>
                 xmlw.WriteEndElement()
@@ -1720,10 +1720,10 @@ Public Class frmFraEmiFras
             '              <GrossAmount>100.00</GrossAmount>
             uGrossAmount = uTotalCost - uDiscountAmount
             uGrossAmount = FormatNum(uGrossAmount, 2, True)
-            codTaxType = Format(uGrossAmount, "###0.00")
-            codTaxType = codTaxType.Replace(",", ".")
+            strValor = Format(uGrossAmount, "###0.00")
+            strValor = strValor.Replace(",", ".")
             xmlw.WriteStartElement("GrossAmount")
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()      'GrossAmount
             '-------------------------------------------------------------------
             '-------------------------------------------------------------------
@@ -1732,28 +1732,28 @@ Public Class frmFraEmiFras
             '                  <Tax>
             xmlw.WriteStartElement("Tax")
             '                      <TaxTypeCode>01</TaxTypeCode>
-            codTaxType = "01"
+            strValor = "01"
             xmlw.WriteStartElement("TaxTypeCode")
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()
             '-------------------------------------------------------------------
             'Percentage IVA.
             uTaxRate = ValCDbl(myRow("Iva"))
             '                      <TaxRate>21.00</TaxRate>
-            codTaxType = Format(uTaxRate, "##0.00")
-            codTaxType = codTaxType.Replace(",", ".")
+            strValor = Format(uTaxRate, "##0.00")
+            strValor = strValor.Replace(",", ".")
             xmlw.WriteStartElement("TaxRate")
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()
             '                      <TaxableBase>
             xmlw.WriteStartElement("TaxableBase")
             'Amount wiyhout VAT
             '                          <TotalAmount>100.00</TotalAmount>
             uTaxableBase = ValCDbl(myRow("Importe"))
-            codTaxType = Format(uTaxableBase, "###0.00")
-            codTaxType = codTaxType.Replace(",", ".")
+            strValor = Format(uTaxableBase, "###0.00")
+            strValor = strValor.Replace(",", ".")
             xmlw.WriteStartElement("TotalAmount")    '"TotalAmount"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'TotalAmount
             '                      </TaxableBase>
             xmlw.WriteEndElement()
@@ -1784,34 +1784,34 @@ Public Class frmFraEmiFras
             '          <Installment>
             xmlw.WriteStartElement("Installment")
             '<InstallmentDueDate>2010-03-22</InstallmentDueDate>
-            codTaxType = Format(myRow("Vto"), "yyyy-MM-dd")
+            strValor = Format(myRow("Vto"), "yyyy-MM-dd")
             xmlw.WriteStartElement("InstallmentDueDate")    '"InstallmentDueDate"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'InstallmentDueDate
             '<InstallmentAmount>116.00</InstallmentAmount>
             uTaxableBase = ValCDbl(myRow("Importe"))
-            codTaxType = Format(uTaxableBase, "###0.00")
-            codTaxType = codTaxType.Replace(",", ".")
+            strValor = Format(uTaxableBase, "###0.00")
+            strValor = strValor.Replace(",", ".")
             xmlw.WriteStartElement("InstallmentAmount")    '"InstallmentAmount"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'InstallmentAmount
             ' <PaymentMeans>02</PaymentMeans>
-            codTaxType = "02"
+            strValor = "02"
             xmlw.WriteStartElement("PaymentMeans")    '"PaymentMeans"
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()               'PaymentMeans
             '           <AccountToBeDebited>
             xmlw.WriteStartElement("AccountToBeDebited")
 
             '              <IBAN>
-            codTaxType = mregCli.IBAN
+            strValor = mregCli.IBAN
             xmlw.WriteStartElement("IBAN")
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()
             '              <BIC>
-            codTaxType = mregCli.BIC
+            strValor = mregCli.BIC
             xmlw.WriteStartElement("BIC")
-            xmlw.WriteString(codTaxType)
+            xmlw.WriteString(strValor)
             xmlw.WriteEndElement()
             '           </AccountToBeDebited>
             xmlw.WriteEndElement()               'AccountToBeDebited
